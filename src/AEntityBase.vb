@@ -1,0 +1,187 @@
+Imports System.Reflection
+
+''' <summary>
+''' Base for entities that validate themselves and, through reflection, their public child entities
+''' and lists of child entities, gathering every message in ValidityErrors.
+''' </summary>
+Public MustInherit Class AEntityBase
+    Implements IEntityBase
+
+    Private _isValidated As Boolean = False
+    Private _isValid As Boolean = False
+    Private _validityErrors As New List(Of String)
+    Private _hasBeenValidated As Boolean = False
+
+    Public MustOverride Function Validate() As Boolean Implements IEntityBase.Validate
+
+    Public ReadOnly Property IsValid() As Boolean Implements IEntityBase.IsValid
+        Get
+            ' Each read of IsValid runs Validate again and walks the children again; nothing is
+            ' cached for callers of this property.
+            Dim currentValid As Boolean = Me.Validate()
+            Dim childrenValid As Boolean = Me.checkChildrensValidity()
+            ' Set before the result is stored, so a parent that checks this entity later reads
+            ' CurrentValidState and does not validate it a second time.
+            _hasBeenValidated = True
+            _isValid = currentValid And childrenValid
+            Return _isValid
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The last result of IsValid without running Validate again; False until IsValid has been read
+    ''' once.
+    ''' </summary>
+    Friend ReadOnly Property CurrentValidState() As Boolean
+        Get
+            Return _isValid
+        End Get
+    End Property
+
+    Friend ReadOnly Property HasBeenValidated() As Boolean
+        Get
+            Return _hasBeenValidated
+        End Get
+    End Property
+
+    Public Sub AddErrorMessage(ByVal message As String, ByVal ParamArray args() As Object) Implements IEntityBase.AddErrorMessage
+        Dim formattedMessage As String = String.Empty
+
+        ' With arguments the message is a format string, e.g. ("Field {0} missing", "Name") stores
+        ' "Field Name missing". If formatting throws, for example "{1}" with a single argument,
+        ' the unformatted text is stored instead.
+        If (args.Length > 0) Then
+            Try
+                formattedMessage = String.Format(message, args)
+
+            Catch ex As Exception
+                formattedMessage = message
+
+            End Try
+        Else
+            formattedMessage = message
+        End If
+
+        _validityErrors.Add(formattedMessage)
+    End Sub
+
+    Public ReadOnly Property ValidityErrors() As System.Collections.Generic.List(Of String) Implements IEntityBase.ValidityErrors
+        Get
+            Return _validityErrors
+        End Get
+    End Property
+
+
+    Private Function checkChildrensValidity() As Boolean
+        Dim childrenValid As Boolean = True
+
+        ' Properties whose type is a generic collection have each item checked. Other properties
+        ' whose type implements IEntityBase are checked only when the runtime value derives from
+        ' AEntityBase.
+        For Each prop As PropertyInfo In Me.GetType().GetProperties()
+            Dim propertyType As Type = prop.PropertyType
+            Dim interfaceType As Type = propertyType.GetInterface("IEntityBase")
+
+            If (isPropertyAGenericList(prop)) Then
+                Dim col As Object = prop.GetValue(Me, Nothing)
+                Me.validateListTypes(prop, col)
+
+            ElseIf (interfaceType IsNot Nothing) Then
+                Dim value = DirectCast(prop.GetValue(Me, Nothing), Object)
+                ' The new instance is only used to test its type, so the child's runtime type
+                ' needs a public parameterless constructor.
+                Dim v = DirectCast(Activator.CreateInstance(value.GetType), Object)
+                Dim doesInheritAbstract As Boolean = v.GetType.IsSubclassOf(GetType(AEntityBase))
+
+                If (doesInheritAbstract) Then
+                    Dim child As AEntityBase = DirectCast(prop.GetValue(Me, Nothing), AEntityBase)
+                    If Not Me.checkValidityAndAddErrors(child) Then
+                        childrenValid = False
+                    End If
+                End If
+            End If
+
+        Next
+
+        Return childrenValid
+    End Function
+
+    Private Function isPropertyAGenericList(ByVal prop As PropertyInfo) As Boolean
+        For Each t As Type In prop.PropertyType.GetInterfaces
+            ' Counts as a collection when an implemented interface is generic with definition
+            ' IEnumerable, IList or List, and the property type itself has generic arguments.
+            Dim isCustomCollection = (t.IsGenericType AndAlso Me.isCollectionType(t.GetGenericTypeDefinition)) AndAlso prop.PropertyType.GetGenericArguments.Count > 0
+            If isCustomCollection Then
+                Return True
+            End If
+
+            Return False
+        Next
+
+        Return False
+    End Function
+
+    Private Function isCollectionType(ByVal t As Type) As Boolean
+        Dim target As Type = t.GetGenericTypeDefinition
+
+        If target Is GetType(IEnumerable(Of )) Then
+            If target.GetGenericArguments.Count > 0 Then
+                Return True
+            End If
+
+            Return False
+        End If
+
+        If target Is GetType(IList(Of )) Then
+            If target.GetGenericArguments.Count > 0 Then
+                Return True
+            End If
+
+            Return False
+        End If
+
+        If target Is GetType(List(Of )) Then
+            If target.GetGenericArguments.Count > 0 Then
+                Return True
+            End If
+
+            Return False
+        End If
+
+        Return False
+    End Function
+
+    Private Function validateListTypes(ByVal prop As PropertyInfo, ByVal list As System.Collections.IEnumerable) As Boolean
+        Dim listType As Type = prop.PropertyType
+        Dim allValid As Boolean = True
+
+        For Each obj In list
+            ' Items that do not derive from AEntityBase are skipped and do not affect the result.
+            Dim doesInheritAbstract As Boolean = obj.GetType.IsSubclassOf(GetType(AEntityBase))
+
+            If (doesInheritAbstract) Then
+                Dim child As AEntityBase = DirectCast(obj, AEntityBase)
+                If Not Me.checkValidityAndAddErrors(child) Then
+                    allValid = False
+                End If
+            End If
+        Next
+
+        Return allValid
+    End Function
+
+    Private Function checkValidityAndAddErrors(ByVal baseClass As AEntityBase) As Boolean
+        ' A child not yet validated is validated here and its errors are copied into this entity.
+        ' An already validated child only contributes its stored state, so its errors are not
+        ' copied again.
+        If (Not baseClass.HasBeenValidated) AndAlso (Not baseClass.IsValid) Then
+            Me._validityErrors.AddRange(baseClass.ValidityErrors)
+            Return False
+        ElseIf (Not baseClass.HasBeenValidated) AndAlso (baseClass.IsValid) Then
+            Return True
+        End If
+
+        Return baseClass.CurrentValidState
+    End Function
+
+    End Class

@@ -1,0 +1,32 @@
+#Region "Imports"
+
+Imports ERecordingModule.DataAccess
+Imports ERecordingModule.DataAccess.DynamicQuery
+
+#End Region
+
+Namespace DataAccess.Entity
+
+#Region "PackageQueryByStatusOfNotAccepted"
+
+    Friend Class PackageQueryByStatusOfNotAccepted
+        Inherits QueryWrapper(Of PackageQueryRepository)
+
+        Public Sub New(ByVal queryComponent As QueryComponent(Of PackageQueryRepository))
+            MyBase.New(queryComponent)
+        End Sub
+
+        Public Overrides Function Query() As System.Linq.IQueryable(Of PackageQueryRepository)
+            Dim baseQuery As System.Linq.IQueryable(Of PackageQueryRepository) = MyBase.Query()
+
+            ' Keeps only packages whose status ID is neither 2 nor 4, on top of any filtering the
+            ' wrapped query component already applies.
+            Return baseQuery.Where(Function(data As PackageQueryRepository) data.Status.StatusID <> 2 And data.Status.StatusID <> 4)
+
+        End Function
+
+    End Class
+
+#End Region
+
+End Namespace

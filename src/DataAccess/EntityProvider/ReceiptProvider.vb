@@ -1,0 +1,19 @@
+Imports System
+Imports ERecordingModule.Common.Interfaces
+Imports ERecordingModule.DataAccess.BaseProviders
+
+Namespace DataAccess.EntityProvider
+    Friend Class ReceiptProvider
+        Inherits AReceiptProvider
+
+        ''' <summary>
+        ''' Returns Nothing for every ePackageId, so callers must handle a missing receipt.
+        ''' </summary>
+        Public Overrides Function GetPackageReceipt(ePackageId As Integer) As Object
+            Return Nothing
+        End Function
+
+        Public Overrides Sub RecordPackageId(package As Common.Interfaces.IRequestPackage)
+        End Sub
+    End Class
+End Namespace

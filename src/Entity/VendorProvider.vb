@@ -1,0 +1,62 @@
+Imports System.Data.SqlClient
+Imports ERecordingModule.DataAccess
+
+
+Namespace Entity
+Public Class VendorProvider
+    Inherits AVendorProvider
+
+
+    ''' <summary>
+    ''' Only the hash of the supplied password is compared with the stored value, and an unknown
+    ''' username gives False.
+    ''' </summary>
+    Public Overrides Function AreVendorCredentialsValid(ByVal username As String, ByVal password As String) As Boolean
+        Dim vndr As eVendors
+
+        ' FirstOrDefault yields Nothing when no username matches, and only one row is taken if
+        ' usernames repeat.
+        vndr = DataController.GetContext.eVendors.Where(Function(vendor) vendor.Username = username).FirstOrDefault
+
+        If Not vndr Is Nothing Then
+            If vndr.Password = password.Hash Then Return True
+        End If
+        Return False
+    End Function
+
+
+    Public Overrides Function GetVendor(ByVal code As String) As IVendor
+        Dim evendor = DataController.GetContext.eVendors.Where(Function(vendor) vendor.VendorCode = code).FirstOrDefault
+        Return evendor.ToVendor
+    End Function
+
+    Public Overrides Function GetVendor(ByVal id As Integer) As IVendor
+        Dim evendor = DataController.GetContext.eVendors.Where(Function(vendor) vendor.eVendorID = id).FirstOrDefault
+        Return evendor.ToVendor
+    End Function
+
+    Public Overrides Function GetVendors() As IEnumerable(Of IVendor)
+        Dim Evendors = From vendor In DataController.GetContext.eVendors
+        Dim vendorObjs As New List(Of IVendor)
+        ' The query runs here, and every vendor row is converted into a list held in memory.
+        For Each vendor In Evendors
+            vendorObjs.Add(vendor.ToVendor)
+        Next
+        Return vendorObjs
+    End Function
+
+
+    ''' <summary>
+    ''' Writes go through the SQL provider rather than the entity context.
+    ''' </summary>
+    Public Overrides Function AddVendor(ByVal newVendor As IVendor) As Integer
+        Dim provider As New ERecordingModule.Sql.VendorSqlProvider
+        Return provider.AddVendor(newVendor)
+    End Function
+
+    Public Overrides Function ChangeVendorInfo(ByVal changedVendor As IVendor) As Boolean
+        Dim provider As New ERecordingModule.Sql.VendorSqlProvider
+        Return provider.ChangeVendorInfo(changedVendor)
+    End Function
+End Class
+End Namespace

@@ -1,0 +1,117 @@
+Imports System.Data.SqlClient
+Imports ERecordingModule.DataAccess
+Imports System.Data
+
+Namespace Sql
+Public Class PackageProvider
+    Inherits ADataHelper
+
+
+
+    ''' <summary>
+    ''' save new or updated eRecording information for a package
+    ''' </summary>
+    ''' <param name="package"></param>
+    ''' <returns></returns>
+    Public Function SavePackage(ByVal package As IRequestPackage) As Boolean
+        ' Any missing party, status or package body stops the save before the database is touched,
+        ' because the parameter builder reads a member of each of them.
+        If ValidatePackage(package).Count = 0 Then
+            ' An id above zero means the package already has a row, while zero or a negative id is
+            ' treated as a new package.
+            If package.ePackageId > 0 Then
+                'existing package... update it
+                ChangePackage(package)
+                ' Rejections are keyed by the existing package id, so they are written after the
+                ' package row is updated.
+                DataController.Rejections.SavePackageRejections(package.ePackageId, package.Status)
+                If package.Status.Description = StatusType.Recorded Then
+                    'if the package is in 'recorded' status then archive it
+                    DataController.History.ArchivePackage(package)
+                End If
+
+            Else ' new package... just insert it
+                Dim id = InsertPackage(package)
+                ' The XML row is keyed by the identity returned from the insert, so it has to
+                ' follow InsertPackage.
+                SavePackageXML(id, package.OriginalXmlRequest)
+            End If
+
+        Else
+            Return False
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Insert a new eRecording package into the db (only call this for new packages)
+    ''' </summary>
+    ''' <param name="package"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Protected Function InsertPackage(ByVal package As IRequestPackage) As Integer
+        ' SCOPE_IDENTITY returns the identity created in this scope, so rows inserted by triggers
+        ' in other tables do not change the returned id.
+        Dim id As Integer = Insert(Of Integer)("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber, SubmitterName, DateTimeReceived, XMLRelativePath, XMLFileName) VALUES (@eVendorID,@StatusID,@PackageNumber,@SubmitterName, @DateTimeReceived,@XMLRelativePath,@XMLFileName) SELECT SCOPE_IDENTITY()", getPackageParameters(package))
+        Return id
+    End Function
+
+    ''' <summary>
+    ''' Make changes to an existing eRecording packages data
+    ''' </summary>
+    ''' <param name="package"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Protected Function ChangePackage(ByVal package As IRequestPackage) As Boolean
+        Update("UPDATE ePackage SET eVendorID = @eVendorID, StatusID = @StatusID, PackageNumber = @PackageNumber, SubmitterName = @SubmitterName, DateTimeReceived = @DateTimeReceived, XMLRelativePath = @XMLRelativePath, XMLFileName = @XMLFileName WHERE ePackageID = @ePackageID", getPackageParameters(package))
+    End Function
+
+    ''' <summary>
+    ''' save or replace the full result xml in the db
+    ''' </summary>
+    ''' <param name="ePackageId"></param>
+    ''' <param name="xml"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Protected Function SavePackageXML(ByVal ePackageId As Integer, ByVal xml As String) As Boolean
+        Dim id As Integer
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New ERecordingModule.DataAccess.Parameter("@ePackageID", DbType.Int32, ePackageId))
+        pars.Add(New ERecordingModule.DataAccess.Parameter("@FullXML", DbType.String, xml))
+        id = Insert(Of Integer)("INSERT INTO ePackageXML (ePackageID, FullXML) VALUES (@ePackageID, @FullXML) SELECT SCOPE_IDENTITY()", pars)
+
+        ' A positive identity means the XML row was inserted.
+        Return id > 0
+    End Function
+
+    ''' <summary>
+    ''' Returns one message per missing member, and an empty list means the package can be saved.
+    ''' </summary>
+    Private Function ValidatePackage(ByVal package As IRequestPackage) As List(Of String)
+        Dim errors As New List(Of String)
+        If package.SubmittingParty Is Nothing Then errors.Add("Submitting Party is null")
+        If package.RequestingParty Is Nothing Then errors.Add("Requesting Party is null")
+        If package.ReceivingParty Is Nothing Then errors.Add("Receiving Party is null")
+        If package.Status Is Nothing Then errors.Add("Status of Request is null")
+        If package.Package Is Nothing Then errors.Add("Package is null")
+        Return errors
+    End Function
+
+    Private Function getPackageParameters(ByVal package As IRequestPackage) As List(Of IDbDataParameter)
+        Dim params As New List(Of IDbDataParameter)
+        ' The same parameter set serves insert and update, and the insert text does not use
+        ' @ePackageID.
+        params.Add(New ERecordingModule.DataAccess.Parameter("@ePackageID", DbType.Int32, package.ePackageId))
+        params.Add(New ERecordingModule.DataAccess.Parameter("@eVendorID", DbType.Int32, package.SubmittingParty.Id))
+        params.Add(New ERecordingModule.DataAccess.Parameter("@StatusID", DbType.Int32, package.Status.Description))
+        params.Add(New ERecordingModule.DataAccess.Parameter("@PackageNumber", DbType.String, package.Package.Id))
+        params.Add(New ERecordingModule.DataAccess.Parameter("@SubmitterName", DbType.String, package.RequestingParty.UparsedName))
+        ' When the package has no time of its own, the local time of saving is stored instead.
+        params.Add(New ERecordingModule.DataAccess.Parameter("@DateTimeReceived", DbType.DateTime, If(package.DateTimeOf.HasValue, package.DateTimeOf.Value, Date.Now)))
+        params.Add(New ERecordingModule.DataAccess.Parameter("@XMLRelativePath", DbType.String, package.XmlRelativePath))
+        params.Add(New ERecordingModule.DataAccess.Parameter("@XMLFileName", DbType.String, package.XmlFileName))
+        Return params
+    End Function
+
+End Class
+End Namespace
