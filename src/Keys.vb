@@ -27,4 +27,13 @@ Public Module Keys
 
 #End Region 'Public Fields
 
+    ''' <summary>
+    ''' Keys of the party name options: the name template with [first], [middle] and [last], and
+    ''' the casing ("yes" uppercases).
+    ''' </summary>
+    Public NotInheritable Class Formatting
+        Public Const eRecordingNameFormat As String = "erecording_partyname_format"
+        Public Const eRecordingNameCasing As String = eRecordingPartyNameCasing
+    End Class
+
 End Module

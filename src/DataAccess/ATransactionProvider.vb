@@ -21,7 +21,7 @@ Namespace DataAccess
         ''' hasHelperImages is passed through unchanged; implementations decide which items it
         ''' includes or leaves out.
         ''' </summary>
-        Public MustOverride Function GetAllItemsByQueue(queueId As Integer, hasHelperImages As Boolean) As List(Of ERecordingModule.IActionItem)
+        Public MustOverride Function GetAllItemsByQueue(queueId As Integer, hasHelperImages As Boolean) As List(Of IActionItem)
         ''' <summary>
         ''' In current design, default validation items are based on Document not Package.
         ''' When a new Package get recevied, a set of default action items defined for the document are
@@ -49,13 +49,13 @@ Namespace DataAccess
         ''' 
         ''' Used cusotm entity instead of GetPackageFor Queue which has no needed Document record.
         ''' </summary>
-        Public MustOverride Function GetDefaultItemsForDocument() As IEnumerable(Of ERecordingModule.IActionItem)
+        Public MustOverride Function GetDefaultItemsForDocument() As IEnumerable(Of IActionItem)
 
         ''' <summary>
         ''' Like GetDefaultItemsForDocument, this takes no parameters. The document it works on must
         ''' be supplied to the implementation by some other means, not by this call.
         ''' </summary>
-        Public MustOverride Function GetItemsForDocumentWithHelper() As IEnumerable(Of ERecordingModule.IActionItem)
+        Public MustOverride Function GetItemsForDocumentWithHelper() As IEnumerable(Of IActionItem)
 
     End Class
 End Namespace

@@ -15,7 +15,7 @@ Public MustInherit Class AEntityBase
     ''' <returns>A boolean Value. Evaluates to TRUE if the class is valid, FALSE if it is not. 
     ''' Errors are added to the ValidityErrors list</returns>
     ''' <remarks>Errors are added through AddErrorMessage function</remarks>
-    Public MustOverride Function Validate() As Boolean
+    Public MustOverride Function Validate() As Boolean Implements IEntityBase.Validate
 
 #Region "Constructors"
 
@@ -88,7 +88,7 @@ Public MustInherit Class AEntityBase
     ''' String.Format is used only when arguments are given. If formatting throws, the raw message
     ''' is stored, so a message with stray braces is kept.
     ''' </summary>
-    Public Sub AddErrorMessage(ByVal message As String, ByVal ParamArray args() As Object)
+    Public Sub AddErrorMessage(ByVal message As String, ByVal ParamArray args() As Object) Implements IEntityBase.AddErrorMessage
         Dim output As String = String.Empty
 
         If args.Length > 0 Then

@@ -61,7 +61,7 @@ Public Class ActionItem
     ''' IsActive is not set in the constructor, so it starts False.
     ''' </summary>
     Private _isActive As Boolean
-    Public Property IsActive() As Boolean
+    Public Property IsActive() As Boolean Implements IActionItem.IsActive
         Get
             Return _isActive
         End Get
@@ -72,7 +72,7 @@ Public Class ActionItem
     End Property
 
     Private _sort As Integer
-    Public Property Sort() As Integer
+    Public Property Sort() As Integer Implements IActionItem.Sort
         Get
             Return _sort
         End Get
@@ -83,7 +83,7 @@ Public Class ActionItem
     End Property
 
     Private _documentType As TypeDefinition.EmbeddedDocumentType
-    Public Property Type() As ERecordingModule.TypeDefinition.EmbeddedDocumentType
+    Public Property Type() As ERecordingModule.TypeDefinition.EmbeddedDocumentType Implements IActionItem.Type
         Get
             Return _documentType
         End Get

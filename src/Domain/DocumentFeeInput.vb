@@ -83,7 +83,7 @@ Public Class DocumentFeeInput : Inherits AEntityBase
         Me.disposedValue = True
     End Sub
 
-    Public Sub Dispose()
+    Public Sub Dispose() Implements IDisposable.Dispose
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub

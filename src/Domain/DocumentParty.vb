@@ -38,7 +38,7 @@ Public Class DocumentParty
         End Set
     End Property
 
-    Public Property UnparsedName As String Implements Contracts.IDocumentParty.UnparsedName
+    Public Property UnparsedName As String Implements IDocumentParty.UnparsedName
         Get
             Return _unParsedName
         End Get
@@ -47,7 +47,7 @@ Public Class DocumentParty
         End Set
     End Property
 
-    Public Property FirstName As String Implements Contracts.IDocumentParty.FirstName
+    Public Property FirstName As String Implements IDocumentParty.FirstName
         Get
             Return _firstName
         End Get
@@ -56,7 +56,7 @@ Public Class DocumentParty
         End Set
     End Property
 
-    Public Property LastName As String Implements Contracts.IDocumentParty.LastName
+    Public Property LastName As String Implements IDocumentParty.LastName
     Get
         Return _lastName
     End Get
@@ -65,7 +65,7 @@ Public Class DocumentParty
     End Set
     End Property
 
-    Public Property MiddleName As String Implements Contracts.IDocumentParty.MiddleName
+    Public Property MiddleName As String Implements IDocumentParty.MiddleName
         Get
             Return _middleName
         End Get
@@ -79,7 +79,7 @@ Public Class DocumentParty
     ''' [middle] and [last] tags is used. Otherwise the unparsed name is used, and with neither,
     ''' String.Empty. The result is trimmed either way.
     ''' </summary>
-    Public ReadOnly Property FullName As String Implements Contracts.IDocumentParty.FullName
+    Public ReadOnly Property FullName As String Implements IDocumentParty.FullName
         Get
         ' This only tests whether any part is set. "" & "" & "" is empty, and & treats Nothing as
         ' empty, so a part set to Nothing does not throw here.
@@ -99,7 +99,7 @@ Public Class DocumentParty
         End Get
     End Property
 
-    Public Property FullNameFormat As String Implements Contracts.IDocumentParty.FullNameFormat
+    Public Property FullNameFormat As String Implements IDocumentParty.FullNameFormat
         Get
             Return _fullNameFormat
         End Get

@@ -289,7 +289,7 @@ Namespace Domain
         ''' Matches by Id against Package.Documents, so Package must be set before calling. When no
         ''' document matches, the rejection is dropped and the status is left unchanged.
         ''' </summary>
-        Public Sub AddDocumentRejection(ByVal document As IERecordDocument, ByVal rejection As IRecordingError)
+        Public Sub AddDocumentRejection(ByVal document As IERecordDocument, ByVal rejection As IRecordingError) Implements IRequestPackage.AddDocumentRejection
             'Try to find the document based on it's Id.
             Dim doc = Me.Package.Documents.Find(Function(d) d.Id = document.Id)
             If doc IsNot Nothing Then
@@ -325,7 +325,7 @@ Namespace Domain
 
         End Sub
 
-        Public Function GetStartingWorkflowId() As Integer
+        Public Function GetStartingWorkflowId() As Integer Implements IRequestPackage.GetStartingWorkflowId
             Return Nothing
         End Function
         Public Property Comments() As String Implements Domain.IRequestPackage.Comments

@@ -107,7 +107,7 @@ Public Class PackageFileArchive
     ''' Acts only for OverturnStatus when StatusID is 4. It then moves the file from the Accepted
     ''' tree to the same relative path and name in the Rejected tree. Delete does nothing here.
     ''' </summary>
-    Public Shared Sub Move(package As Repository.ePackage, processType As PackageFileArchive.FileProcessType)
+    Public Shared Sub Move(package As ePackage, processType As PackageFileArchive.FileProcessType)
 
         If package Is Nothing OrElse package.ePackageID <= 0 Then
             Throw New System.NullReferenceException("Package must have a value to Archive original Xml.")

@@ -1,3 +1,5 @@
+Imports Utilities.Workflow
+
 Namespace Workflow
 Public Class ArchiveXML
     Implements IWorkflowStepper
@@ -16,7 +18,7 @@ Public Class ArchiveXML
 
     End Sub
 
-    Public Function PerformStep() As TypeDefinition.StepStatus Implements IWorkflowStepper.PerformStep
+    Public Function PerformStep() As StepStatus Implements IWorkflowStepper.PerformStep
 
     End Function
 

@@ -1,7 +1,6 @@
-Imports ERecordingModule.Common.Interfaces
 
 
-Namespace Common.Domain
+Namespace Domain
   ''' <summary>
   ''' Holds the assessor number as text.
   ''' </summary>

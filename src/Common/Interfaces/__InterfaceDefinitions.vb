@@ -1,4 +1,4 @@
-Namespace Common.Interfaces
+Namespace Domain
 
 #Region "ePackage"
     ''' <summary>
@@ -74,6 +74,8 @@ Namespace Common.Interfaces
         Property Value As String
 
         Property ValueType As String
+
+        ReadOnly Property FeeCode As String
     End Interface
 
     Public Interface IDocumentParty
@@ -326,12 +328,19 @@ Namespace Common.Interfaces
         ''' Nothing stays distinct from a zero limit.
         ''' </summary>
         Property MaxPayment As Decimal?
+
+        ReadOnly Property MainDocument As IERecordDocument
     End Interface
 
     Public Interface IParty
         Property Location As Domain.Location
         Property Id As Integer
         Property Type As TypeDefinition.PartyType
+        Property UnparsedName As String
+    End Interface
+
+    Public Interface IReceivingParty
+        Inherits IParty
     End Interface
 
 
@@ -410,6 +419,7 @@ Namespace Common.Interfaces
         Property PageNumber As Integer
         Property LowestSequece As Integer
         ReadOnly Property TempText As String
+        Property IsUserAdded As Boolean
     End Interface
 
     ''' <summary>
@@ -454,7 +464,7 @@ Namespace Common.Interfaces
         Property DocumentCount As Integer?
         Property HasAnnotations As Boolean
         Property IsRehydrated As Boolean
-        Property QueueManager As QueueWorkflow.IQueueManager
+        Property QueueManager As IQueueManager
         Property HasPriorRejection As Boolean
         Sub AddDocumentRejection(document As IERecordDocument, rejection As IRecordingError)
         Function GetStartingWorkflowId() As Integer
@@ -462,6 +472,26 @@ Namespace Common.Interfaces
         Property MaxPayment As Decimal?
         Property ReceiptMemo As String
         ReadOnly Property FeesMessage As String
+        Property QueueDateTime As Date?
+        Property CurrentQueueId As Integer?
+        Property StateController As ERecordingStateController
+    End Interface
+
+    Public Interface ICheckoutState(Of T)
+        Property Id As Integer
+        Property Item As T
+        Property User As IUser
+        Property Workstation As String
+        Property Expiration As Date
+        Property IsCheckedOut As Boolean
+        Property ApplicationId As String
+    End Interface
+
+    Public Interface IRequest
+        Property InternalAcctId As Integer
+        Property DateTimeOf As DateTime?
+
+        Property Packages As List(Of IPackage)
     End Interface
 
 
@@ -549,7 +579,28 @@ Namespace Common.Interfaces
 
 #Region "BrateNo Objects"
 
-    Namespace BrateNo
+    Namespace Contracts
+
+        Public Interface IDocument
+            Property Id As Integer
+            Property ePackageId As Integer
+            Property DocumentSequence As Integer
+            Property Number As String
+            Property CreatedByName As String
+            Property ReceiptNumber As String
+            Property InstrumentID As Integer
+            Property ReceiptId As Integer
+            Property Instrument As IDocumentInstrument
+            Property Images As IEnumerable(Of IDocumentImage)
+            Property Consideration As Decimal?
+            Property MortgageAmount As Decimal?
+            Property CreatorID As Integer?
+            Property Pages As Integer?
+            Property eRecorded As Boolean?
+            Property RecordedDate As Date?
+            Property TransactionFees As IEnumerable(Of IFee)
+            Function TotalAmount() As Decimal
+        End Interface
 
         Public Interface IDocumentImage
             Property DocumentId As Integer
@@ -582,7 +633,7 @@ Namespace Common.Interfaces
 
 
             Property RecordingParty As IRequestingParty
-            Property BrateNoParty As Interfaces.IReceivingParty
+            Property BrateNoParty As IReceivingParty
 
 
             Property RecordingVendor As ISubmittingParty
@@ -604,13 +655,6 @@ Namespace Common.Interfaces
             Property TypeOtherDescription As String
         End Interface
 
-
-        Public Interface IRequest
-            Property InternalAcctId As Integer
-            Property DateTimeOf As DateTime?
-
-            Property Packages As List(Of IPackage)
-        End Interface
 
         Public Interface IResponse
             Property InternalAcctId As Integer

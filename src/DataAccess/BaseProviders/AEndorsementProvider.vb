@@ -1,6 +1,5 @@
-Imports ERecordingModule.Common.Interfaces
 
-Namespace DataAccess.BaseProviders
+Namespace DataAccess
     ''' <summary>
     ''' Implementations get the package and its original submission documents as separate arguments
     ''' and work from the list they are given.

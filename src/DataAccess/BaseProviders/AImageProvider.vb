@@ -3,12 +3,9 @@ Option Strict Off
 
 Imports System.Collections.Generic
 Imports System.Linq
-Imports ERecordingModule.Common.DataAccess
-Imports ERecordingModule.Common.Interfaces
-Imports ERecordingModule.BaseProviders.Common
 Imports Utilities.Contracts
 
-Namespace DataAccess.BaseProviders
+Namespace DataAccess
 ''' <summary>
 ''' Base for image storage. Reads go through FindBy or the default indexer, which look up one image
 ''' by its numeric id. Writes go through SaveImage, because assigning through the indexer always

@@ -1,11 +1,9 @@
 Option Explicit On
 Option Strict Off
 
-Imports ERecordingModule.BaseProviders.Common
-Imports ERecordingModule.Common.Interfaces
 Imports System.Collections.Generic
 
-Namespace DataAccess.BaseProviders
+Namespace DataAccess
 ''' <summary>
 ''' Instrument types can be found by String code or by Int32 id. FindInstrumentLabelsDefined takes
 ''' the same Int32 id as FindInstrumentTypeById and only answers True or False.

@@ -1,15 +1,11 @@
 Option Explicit On
 Option Strict Off
 
-Imports ERecordingModule.Common.Domain
-Imports ERecordingModule.Common.Interfaces
-Imports ERecordingModule.Common.TypeDefinition
-Imports ERecordingModule.DataAccess.Resources
-Imports ERecordingModule.Common
+Imports ERecordingModule.TypeDefinition
 Imports System.Collections.Generic
 Imports Utilities
 
-Namespace DataAccess.BaseProviders
+Namespace DataAccess
     ''' <summary>
     ''' Options are stored as string values keyed by name. The generic GetValueFromOptions(Of T)
     ''' sits beside the string overload and returns the value as T. Unlike most providers here, this

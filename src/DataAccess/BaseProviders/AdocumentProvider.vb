@@ -1,6 +1,5 @@
-Imports ERecordingModule.Common.Interfaces
 
-Namespace DataAccess.BaseProviders
+Namespace DataAccess
     ''' <summary>
     ''' Define the required operations to retrieve the original documents from the Document Database Repository.
     ''' </summary>

@@ -16,13 +16,13 @@ Namespace DataAccess.Entity
 							 Select instr.Code, instr.Name, instr.InstrumentID, instr.eRecord, instr.Active
 				' The query runs during this loop, so the rows must be copied into the list before
 				' the context is disposed; returning the query itself would fail later.
-				For Each instr In instrs
+				For Each row In instrs
 					instruments.Add(New InstrumentType() With { _
-					   .Code = instr.Code, _
-					   .Name = instr.Name, _
-					   .Id = instr.InstrumentID, _
-					   .eRecorded = instr.eRecord, _
-					   .Active = instr.Active _
+					   .Code = row.Code, _
+					   .Name = row.Name, _
+					   .Id = row.InstrumentID, _
+					   .eRecorded = row.eRecord, _
+					   .Active = row.Active _
 					})
 				Next
 			End Using

@@ -16,8 +16,8 @@ Namespace DataAccess.Entity
             MyBase.New(queryComponent)
         End Sub
 
-        Public Overrides Function Query() As System.Linq.IQueryable(Of PackageQueryRepository)
-            Dim baseQuery As System.Linq.IQueryable(Of PackageQueryRepository) = MyBase.Query()
+        Public Overrides Function Query(ByVal dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
+            Dim baseQuery As System.Linq.IQueryable(Of PackageQueryRepository) = MyBase.Query(dbContext)
 
             ' Keeps only packages whose status ID is neither 2 nor 4, on top of any filtering the
             ' wrapped query component already applies.

@@ -1,7 +1,6 @@
 Imports System.Data.Objects
 Imports System.Linq.Expressions
 Imports ERecordingModule.Domain
-Imports ERecordingModule.Domain.Ext
 
 Namespace DataAccess.Entity
 
@@ -12,7 +11,7 @@ Namespace DataAccess.Entity
 
         Public Overrides Function GetAllTransactions(ByVal documentId As Integer) As IEnumerable(Of IFee)
             Dim fees As List(Of IFee) = New List(Of IFee)
-            Using db As brateno_eRecordingEntities = Domain.Repository.GetContext()
+            Using db As brateno_eRecordingEntities = Repository.GetContext()
                 Dim recordingTransactions As ObjectSet(Of Transaction) = db.Transactions
                 Dim allFeeItems As ObjectSet(Of FeeItem) = db.FeeItems
                 ' Group join keeps transactions with no matching fee item; only non-voided

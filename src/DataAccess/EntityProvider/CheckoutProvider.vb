@@ -1,10 +1,6 @@
-Imports ERecordingModule.Common.Interfaces
-Imports ERecordingModule.DataAccess.BaseProviders
-Imports ERecordingModule.DataAccess.SqlProviders
-Imports ERecordingModule.Common.Domain
-Imports ERecordingModule.Common
+Imports ERecordingModule.DataAccess.Sql
 
-Namespace DataAccess.EntityProvider
+Namespace DataAccess.Entity
 ''' <summary>
 ''' Package locks are kept in the Checkouts table and keyed by ePackageId. A lock blocks other users
 ''' until its Expiration passes. The same user on the same workstation is never blocked by their own
@@ -19,12 +15,12 @@ Friend Class CheckoutProvider
     ''' </summary>
     Dim _state As ICheckoutState(Of IRequestPackage) = Nothing
 
-    Public Overrides Sub CheckIn(ByVal requestPackage As Common.Interfaces.IRequestPackage)
+    Public Overrides Sub CheckIn(ByVal requestPackage As Domain.IRequestPackage)
         Dim provider As New CheckoutSqlProvider
         provider.CheckPackageIn(requestPackage)
     End Sub
 
-    Public Overrides Sub CheckOut(ByVal requestPackage As Common.Interfaces.IRequestPackage)
+    Public Overrides Sub CheckOut(ByVal requestPackage As Domain.IRequestPackage)
         ' This check also clears an expired lock, or one this user already holds on this machine.
         ' Re-checking out from the same workstation therefore replaces the old row instead of
         ' failing.
@@ -44,7 +40,7 @@ Friend Class CheckoutProvider
     ''' <param name="request"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function CanAccess(request As Common.Interfaces.IRequestPackage) As Boolean
+    Public Overrides Function CanAccess(request As Domain.IRequestPackage) As Boolean
         ' Not read-only: an expired lock, or this user's own lock on this machine, is removed as
         ' part of the check.
         If _IsPackageCheckedOut(request) Then
@@ -61,7 +57,7 @@ Friend Class CheckoutProvider
     ''' <param name="package"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function GetCheckOutInformation(Of TCheckoutItemType)(package As Common.Interfaces.IRequestPackage) As Common.Interfaces.ICheckoutState(Of TCheckoutItemType)
+    Public Overrides Function GetCheckOutInformation(Of TCheckoutItemType)(package As Domain.IRequestPackage) As Domain.ICheckoutState(Of TCheckoutItemType)
         _state = _GetCheckOutState(package)
         ' An expired lock is deleted and reported as Nothing, so callers treat the package as not
         ' checked out.
@@ -78,7 +74,7 @@ Friend Class CheckoutProvider
     ''' </summary>
     ''' <param name="request"></param>
     ''' <remarks></remarks>
-    Friend Overrides Sub RemoveCheckOutForPackage(request As Common.Interfaces.IRequestPackage)
+    Friend Overrides Sub RemoveCheckOutForPackage(request As Domain.IRequestPackage)
         ' Deletes only when the last-read lock belongs to the current user. Another user's lock,
         ' or a Nothing state, is left in place.
         If _state IsNot Nothing AndAlso _state.User IsNot Nothing AndAlso _state.User.UserID = Manager.BrateNoUser.UserID Then
@@ -90,7 +86,7 @@ Friend Class CheckoutProvider
 
 #Region " Private Methods "
 
-    Private Function _IsPackageCheckedOut(request As Common.Interfaces.IRequestPackage) As Boolean
+    Private Function _IsPackageCheckedOut(request As Domain.IRequestPackage) As Boolean
         _state = _GetCheckOutState(request)
         If _state Is Nothing Then
             Return False
@@ -105,7 +101,7 @@ Friend Class CheckoutProvider
         Return True
     End Function
 
-    Private Function _GetCheckOutState(request As Common.Interfaces.IRequestPackage) As ICheckoutState(Of IRequestPackage)
+    Private Function _GetCheckOutState(request As Domain.IRequestPackage) As ICheckoutState(Of IRequestPackage)
         Dim checkOutInfo As ICheckoutState(Of IRequestPackage) = Nothing
 
         Using context As brateno_eRecordingEntities = Repository.GetContext()

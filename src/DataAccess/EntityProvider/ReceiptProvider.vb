@@ -1,8 +1,6 @@
 Imports System
-Imports ERecordingModule.Common.Interfaces
-Imports ERecordingModule.DataAccess.BaseProviders
 
-Namespace DataAccess.EntityProvider
+Namespace DataAccess.Entity
     Friend Class ReceiptProvider
         Inherits AReceiptProvider
 
@@ -13,7 +11,7 @@ Namespace DataAccess.EntityProvider
             Return Nothing
         End Function
 
-        Public Overrides Sub RecordPackageId(package As Common.Interfaces.IRequestPackage)
+        Public Overrides Sub RecordPackageId(package As Domain.IRequestPackage)
         End Sub
     End Class
 End Namespace

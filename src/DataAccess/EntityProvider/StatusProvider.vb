@@ -1,18 +1,15 @@
 Imports System
-Imports ERecordingModule.Common.Interfaces
-Imports ERecordingModule.DataAccess.BaseProviders
 Imports System.Linq
-Imports ERecordingModule.Common.Domain
-Imports ERecordingModule.Common.TypeDefinition
+Imports ERecordingModule.TypeDefinition
 
-Namespace DataAccess.EntityProvider
+Namespace DataAccess.Entity
     Friend Class StatusProvider
         Inherits AStatusProvider
         ''' <summary>
         ''' Gets the Package's status
         ''' </summary>
         Public Overrides Function GetPackageStatus(packageId As Integer) As IStatus
-            Using context = EntityProvider.Repository.GetContext()
+            Using context = Repository.GetContext()
                 ' Inner join: a package whose StatusID has no matching status row yields Nothing,
                 ' the same as an unknown packageId.
                 Dim statusTuple = (From package In context.ePackage

@@ -1,31 +1,28 @@
 Imports System.Data.Objects.SqlClient
-Imports ERecordingModule.Common
-Imports ERecordingModule.Common.Extensions
-Imports ERecordingModule.Common.Interfaces
 Imports Utilities.Workflow
 
-Namespace DataAccess.EntityProvider
-    Public Class WorkflowProvider : Inherits ERecordingModule.DataAccess.BaseProviders.AWorkflowProvider
+Namespace DataAccess.Entity
+    Public Class WorkflowProvider : Inherits ERecordingModule.DataAccess.AWorkflowProvider
 #Region "Public Methods"
         ''' <summary>
         ''' Uses a new WorkflowSqlProvider as the repository.
         ''' </summary>
-        Public Overrides Sub InitializeQueueManagerForPackage(ByVal request As Common.Interfaces.IRequestPackage)
+        Public Overrides Sub InitializeQueueManagerForPackage(ByVal request As Domain.IRequestPackage)
             InitializeQueueManagerForPackage(request, _
-                                         New SqlProviders.WorkflowSqlProvider)
+                                         New Sql.WorkflowSqlProvider)
         End Sub
         ''' <summary>
         ''' Adds one queue definition for every queue that matches a document's instrument code, so
         ''' a document matching three queues adds three definitions. Action items are chosen per
         ''' queue and by whether the document's embedded file has helper images.
         ''' </summary>
-        Public Overrides Sub InitializeQueueManagerForPackage(ByVal request As Common.Interfaces.IRequestPackage, ByVal workflowRepository As IWorkflowTaskRepository)
-            Dim workFlows As New List(Of ERecordingModule.Common.Interfaces.QueueWorkflow.IQueueDefinition)
+        Public Overrides Sub InitializeQueueManagerForPackage(ByVal request As Domain.IRequestPackage, ByVal workflowRepository As IWorkflowTaskRepository)
+            Dim workFlows As New List(Of Domain.IQueueDefinition)
             For Each document In request.FindDocuments
                 Dim workflowTasks = workflowRepository.GetQueuesForInstrumentType(document.InstrumentCode)
                 For Each workflowTask In workflowTasks
                     Dim actionItems As List(Of IActionItem) = Repository.ValidationActions.GetAllItemsByQueue(workflowTask.Id, document.EmbeddedFile.HasHelperImages)
-                    workFlows.Add(New Domain.Workflow.QueueDefinition(workflowTask, document, actionItems))
+                    workFlows.Add(New Domain.QueueDefinition(workflowTask, document, actionItems))
                 Next
 
             Next
@@ -40,7 +37,7 @@ Namespace DataAccess.EntityProvider
             ' The manager is built with the task found from CurrentQueueId first, and only then
             ' given the collected definitions, since AddWorkflowsToQueues is called on the new
             ' manager.
-            request.QueueManager = New Domain.Workflow.QueueManager(CType(request.FindDocuments, List(Of IERecordDocument)), currentTask)
+            request.QueueManager = New Domain.QueueManager(CType(request.FindDocuments, List(Of IERecordDocument)), currentTask)
             request.QueueManager.AddWorkflowsToQueues(workFlows)
 
         End Sub
@@ -61,9 +58,9 @@ Namespace DataAccess.EntityProvider
 
             Dim queuTasks As New List(Of IWorkflowTask)
             If tasks IsNot Nothing Then
-                For Each entity In tasks
+                For Each row In tasks
 
-                    queuTasks.Add(entity.ToQueueTask)
+                    queuTasks.Add(row.ToQueueTask)
                 Next
             End If
             Return queuTasks
@@ -76,7 +73,7 @@ Namespace DataAccess.EntityProvider
                             Select t).FirstOrDefault
 
                 If (task IsNot Nothing) Then
-                    Dim queueTask As New Common.Domain.Workflow.QueueTask
+                    Dim queueTask As New Domain.QueueTask
                     With queueTask
                         .Id = task.TaskID
                         .Name = task.TaskName
@@ -90,7 +87,7 @@ Namespace DataAccess.EntityProvider
 
                     ' A missing queue gives an empty QueueTask, never Nothing, so callers cannot
                     ' test for Nothing to detect an unknown id.
-                    Return New Domain.Workflow.QueueTask
+                    Return New Domain.QueueTask
                 End If
             End Using
         End Function
@@ -109,7 +106,7 @@ Namespace DataAccess.EntityProvider
                 Return count > 0
             End Using
         End Function
-        Public Overrides Function UsersDefaultQueue(ByVal user As Interfaces.IUser) As IWorkflowTask
+        Public Overrides Function UsersDefaultQueue(ByVal user As IUser) As IWorkflowTask
             Using context = Repository.GetContext
                 ' Only type 2 queues count. If several of the user's links are marked DefaultView,
                 ' the query has no ordering, so which one is returned is not fixed.
@@ -128,7 +125,7 @@ Namespace DataAccess.EntityProvider
 
         End Function
 
-        Public Overrides Function GetUsersQueues(user As Interfaces.IUser) As System.Collections.Generic.List(Of IWorkflowTask)
+        Public Overrides Function GetUsersQueues(user As IUser) As System.Collections.Generic.List(Of IWorkflowTask)
             Dim usersqueues As New List(Of IWorkflowTask)
             Using Context = Repository.GetContext
                 Dim queueType As Integer = 2

@@ -1,9 +1,7 @@
 Imports System.Collections.Generic
 Imports System.Data
-Imports ERecordingModule.Common
-Imports ERecordingModule.DataAccess.BaseProviders
 
-Namespace DataAccess.SqlProviders
+Namespace DataAccess.Sql
     Friend Class OptionsSqlProvider
         Inherits AOptionsProvider
 
@@ -54,7 +52,7 @@ Namespace DataAccess.SqlProviders
         End Sub
 
         Public Overrides Function GetWorkflowEnabledSteps() As IEnumerable(Of Utilities.IWorkflowDefinition)
-            Dim options = TestProviders.WorkflowOptionsTest.GetEnabledWorkflows.ToXmlElements
+            Dim options = WorkflowOptionsTest.GetEnabledWorkflows.ToXmlElements
             ' Each Step element needs a name attribute and Instance, Order, Enabled and
             ' IsUserDefined child elements. Children that are missing give Nothing.
             Dim enabledWorkflowsSteps = From workflowStep In options.<Workflow>.<Step>

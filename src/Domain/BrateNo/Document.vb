@@ -188,11 +188,11 @@ Public Class Document
     End Set
     End Property
 
-    Public Property TransactionFees As IEnumerable(Of Contracts.IFee) Implements Contracts.IDocument.TransactionFees
+    Public Property TransactionFees As IEnumerable(Of IFee) Implements Contracts.IDocument.TransactionFees
     Get
         Return _transactions
     End Get
-    Set(ByVal value As IEnumerable(Of Contracts.IFee))
+    Set(ByVal value As IEnumerable(Of IFee))
         _transactions = value
             NotifyPropertyChanged("TransactionFees")
     End Set

@@ -1,8 +1,6 @@
-Imports ERecordingModule.Common.Domain.Workflow
-Imports ERecordingModule.Common.Interfaces
-Imports ERecordingModule.Common.Interfaces.Utilities.Workflow
+Imports Utilities.Workflow
 
-Namespace Common.Interfaces.QueueWorkflow
+Namespace Domain
 
     Public Interface IQueueDefinition
         Property Documents As List(Of IERecordDocument)
