@@ -1,0 +1,87 @@
+Imports System.Data.Common
+
+''' <summary>
+''' The host's part: installs the SQL Server stand-in, connects, sets the clerk and application id,
+''' loads made-up reference rows, and prints what each job returns.
+''' </summary>
+Public Module Program
+
+    Public Sub Main()
+        SqlServer.SqlServerStandIn.Install()
+        Repository.CreateConnectionString("county-sql", "eRecording")
+        Repository.SetApplicationId("RecorderDesk")
+        Manager.BrateNoUser = New BrateNoUser("pclerk", 1, "Pat Clerk", "Recording", 1, 7)
+        Console.WriteLine("1 Connect: " & Repository.ConnectionInfo)
+
+        SeedReferenceRows()
+
+        Console.WriteLine("2 Provider registry: " & Repository.Status.GetType().FullName & ", " & Repository.Options.GetType().FullName)
+        Console.WriteLine("3 Clerk: " & Manager.BrateNoUser.FullName & ", cash drawer option key " & Keys.eRecordingCashDrawer)
+
+        Dim packageId = Execute("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber, SubmitterName) VALUES (@eVendorID, @StatusID, @PackageNumber, @SubmitterName) SELECT SCOPE_IDENTITY()",
+                                "@eVendorID", 1, "@StatusID", 1, "@PackageNumber", "PKG-1001", "@SubmitterName", "Title Co")
+        Console.WriteLine("9 Status: package " & packageId & " is " & Repository.Status.GetPackageStatus(packageId).Description.ToString())
+
+        Dim package As New ERequestPackage(packageId, Date.Now)
+        Repository.Checkouts.CheckOut(package)
+        Dim state = Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package)
+        Console.WriteLine("10 Checkout: held by " & state.User.FullName & " on " & state.Workstation & " until " & state.Expiration.ToString("g"))
+        Manager.BrateNoUser = New BrateNoUser("jdoe", 2, "Jo Doe", "Recording", 1, 8)
+        Console.WriteLine("10 Checkout: another clerk can access: " & Repository.Checkouts.CanAccess(package))
+        Try
+            Repository.Checkouts.CheckOut(package)
+        Catch ex As InvalidOperationException
+            Console.WriteLine("10 Checkout: refused: " & ex.Message)
+        End Try
+        Manager.BrateNoUser = New BrateNoUser("pclerk", 1, "Pat Clerk", "Recording", 1, 7)
+        Repository.Checkouts.CheckIn(package)
+        Console.WriteLine("10 Checkout: after check-in, free: " & Repository.Checkouts.CanAccess(package))
+
+        Console.WriteLine("16 Instruments: " & String.Join(", ", Repository.Instruments.GetInstrumentTypes().Select(Function(i) i.Code & " " & i.Name)) &
+                          "; labels defined for WD: " & Repository.Instruments.FindInstrumentLabelsDefined(Repository.Instruments.FindInstrumentTypeByCode("WD").Id))
+
+        Console.WriteLine("17 Options: cash drawer " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingCashDrawer) &
+                          ", resource path " & Repository.Options.GetValueFromOptions("resource_path"))
+        Repository.Options.ChangeOptionsValue("no", Keys.eRecordingAllowResetPackage)
+        Console.WriteLine("17 Options: allow reset changed to " & Repository.Options.GetValueFromOptions(Keys.eRecordingAllowResetPackage))
+        Repository.Options.DeleteOptionRow(Keys.eRecordingAllowResetPackage)
+        Console.WriteLine("17 Options: after delete, as a number with its default: " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingAllowResetPackage))
+        Console.WriteLine("17 Options: enabled workflow steps " & String.Join(", ", Repository.Options.GetWorkflowEnabledSteps().Select(Function(s) s.StepOrder & " " & s.ClassInstanceName)))
+    End Sub
+
+    ''' <summary>
+    ''' Statuses, users, a vendor, an instrument type and the options a run reads.
+    ''' </summary>
+    Private Sub SeedReferenceRows()
+        For Each status In {1, 2, 4, 5, 6}
+            Execute("INSERT INTO ePackageStatus (StatusID, Description) VALUES (@StatusID, @Description)", "@StatusID", status, "@Description", CType(status, ERecordingModule.TypeDefinition.StatusType).ToString())
+        Next
+        Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (@UserID, @UserName, @FullName, @CashDrawerID)", "@UserID", 1, "@UserName", "pclerk", "@FullName", "Pat Clerk", "@CashDrawerID", 7)
+        Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (@UserID, @UserName, @FullName, @CashDrawerID)", "@UserID", 2, "@UserName", "jdoe", "@FullName", "Jo Doe", "@CashDrawerID", 8)
+        Execute("INSERT INTO Instruments (Code, Name, Active, eRecord, HasLabelsDefined, WorkflowSchemaID) VALUES (@Code, @Name, @Active, @eRecord, @HasLabelsDefined, @WorkflowSchemaID)",
+                "@Code", "WD", "@Name", "Warranty Deed", "@Active", True, "@eRecord", True, "@HasLabelsDefined", True, "@WorkflowSchemaID", 1)
+        For Each [option] In {({Keys.eRecordingCashDrawer, "7"}), ({Keys.eRecordingDepartment, "1"}), ({Keys.BrateNoResourcePath, IO.Path.Combine(IO.Path.GetTempPath(), "erecording-example")}), ({Keys.eRecordingAllowResetPackage, "yes"})}
+            Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", [option](0), "@OptionValue", [option](1))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' One parameterized statement on the module's connection; returns its scalar (the identity).
+    ''' </summary>
+    Private Function Execute(ByVal sql As String, ByVal ParamArray namesAndValues As Object()) As Integer
+        Using connection = DbProviderFactories.GetFactory("System.Data.SqlClient").CreateConnection()
+            connection.ConnectionString = Repository.ConnectionInfo
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                For i = 0 To namesAndValues.Length - 1 Step 2
+                    Dim parameter = command.CreateParameter()
+                    parameter.ParameterName = CStr(namesAndValues(i))
+                    parameter.Value = namesAndValues(i + 1)
+                    command.Parameters.Add(parameter)
+                Next
+                Return Convert.ToInt32(If(command.ExecuteScalar(), 0))
+            End Using
+        End Using
+    End Function
+End Module

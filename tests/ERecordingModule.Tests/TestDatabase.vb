@@ -1,0 +1,58 @@
+Imports System.Data.Common
+
+''' <summary>
+''' Connects the module once to the SQL Server stand-in, as a host does, with the reference rows
+''' the tests share: statuses, two clerks, an instrument type and options.
+''' </summary>
+Public Module TestDatabase
+
+    Private _ready As Boolean
+
+    Public Sub EnsureReady()
+        If _ready Then Return
+        _ready = True
+        SqlServer.SqlServerStandIn.Install()
+        Repository.CreateConnectionString("test-sql", "eRecordingTests")
+        Repository.SetApplicationId("Tests")
+        UseClerk(1)
+        For Each status In {1, 2, 4, 5, 6}
+            Execute("INSERT INTO ePackageStatus (StatusID, Description) VALUES (@StatusID, @Description)", "@StatusID", status, "@Description", "status " & status)
+        Next
+        For Each id In {1, 2}
+            Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (@UserID, @UserName, @FullName, @CashDrawerID)", "@UserID", id, "@UserName", "clerk" & id, "@FullName", "Clerk " & id, "@CashDrawerID", id)
+        Next
+        Execute("INSERT INTO Instruments (Code, Name, Active, eRecord, HasLabelsDefined, WorkflowSchemaID) VALUES (@Code, @Name, @Active, @eRecord, @HasLabelsDefined, @WorkflowSchemaID)",
+                "@Code", "WD", "@Name", "Warranty Deed", "@Active", True, "@eRecord", True, "@HasLabelsDefined", True, "@WorkflowSchemaID", 1)
+        Execute("INSERT INTO Instruments (Code, Name, Active, eRecord, HasLabelsDefined) VALUES (@Code, @Name, @Active, @eRecord, @HasLabelsDefined)",
+                "@Code", "REL", "@Name", "Release", "@Active", False, "@eRecord", True, "@HasLabelsDefined", False)
+        Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.eRecordingCashDrawer, "@OptionValue", "7")
+    End Sub
+
+    Public Sub UseClerk(ByVal id As Integer)
+        Manager.BrateNoUser = New BrateNoUser("clerk" & id, id, "Clerk " & id, "Recording", 1, id)
+    End Sub
+
+    ''' <summary>
+    ''' A new package row in Received status; returns its id.
+    ''' </summary>
+    Public Function NewPackageRow(ByVal number As String) As Integer
+        Return Execute("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber) VALUES (@eVendorID, @StatusID, @PackageNumber) SELECT SCOPE_IDENTITY()", "@eVendorID", 1, "@StatusID", 1, "@PackageNumber", number)
+    End Function
+
+    Public Function Execute(ByVal sql As String, ByVal ParamArray namesAndValues As Object()) As Integer
+        Using connection = DbProviderFactories.GetFactory("System.Data.SqlClient").CreateConnection()
+            connection.ConnectionString = Repository.ConnectionInfo
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                For i = 0 To namesAndValues.Length - 1 Step 2
+                    Dim parameter = command.CreateParameter()
+                    parameter.ParameterName = CStr(namesAndValues(i))
+                    parameter.Value = namesAndValues(i + 1)
+                    command.Parameters.Add(parameter)
+                Next
+                Return Convert.ToInt32(If(command.ExecuteScalar(), 0))
+            End Using
+        End Using
+    End Function
+End Module
