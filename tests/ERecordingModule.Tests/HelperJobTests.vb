@@ -19,4 +19,16 @@ Public Class HelperJobTests
         Assert.Equal(String.Empty, CType(Nothing, String).Hash())
     End Sub
 
+    <Fact>
+    Public Sub PartyNameFollowsTheFormatAndCasingOptions()
+        TestDatabase.EnsureReady()
+        TestDatabase.Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.Formatting.eRecordingNameFormat, "@OptionValue", "[last], [first] [middle]")
+        TestDatabase.Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.Formatting.eRecordingNameCasing, "@OptionValue", "yes")
+        Dim party As New DocumentParty With {.FirstName = "Ann", .MiddleName = "B", .LastName = "Smith"}
+        Assert.Equal("SMITH, ANN B", party.FullName)
+        Assert.Equal("ACME TITLE", New DocumentParty With {.UnparsedName = " Acme Title "}.FullName)
+        TestDatabase.Execute("DELETE FROM Options WHERE OptionKey = @OptionKey", "@OptionKey", Keys.Formatting.eRecordingNameCasing)
+        Assert.Equal("Smith, Ann", New DocumentParty With {.FirstName = "Ann", .LastName = "Smith"}.FullName)
+    End Sub
+
 End Class
