@@ -68,7 +68,7 @@ Public Module Program
     ''' <summary>
     ''' One parameterized statement on the module's connection; returns its scalar (the identity).
     ''' </summary>
-    Private Function Execute(ByVal sql As String, ByVal ParamArray namesAndValues As Object()) As Integer
+    Public Function Execute(ByVal sql As String, ByVal ParamArray namesAndValues As Object()) As Integer
         Using connection = DbProviderFactories.GetFactory("System.Data.SqlClient").CreateConnection()
             connection.ConnectionString = Repository.ConnectionInfo
             connection.Open()

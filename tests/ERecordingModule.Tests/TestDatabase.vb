@@ -1,5 +1,3 @@
-Imports System.Data.Common
-
 ''' <summary>
 ''' Connects the module once to the SQL Server stand-in, as a host does, with the reference rows
 ''' the tests share: statuses, two clerks, an instrument type and options.
@@ -39,20 +37,10 @@ Public Module TestDatabase
         Return Execute("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber) VALUES (@eVendorID, @StatusID, @PackageNumber) SELECT SCOPE_IDENTITY()", "@eVendorID", 1, "@StatusID", 1, "@PackageNumber", number)
     End Function
 
+    ''' <summary>
+    ''' Runs a statement as the example host loads its rows.
+    ''' </summary>
     Public Function Execute(ByVal sql As String, ByVal ParamArray namesAndValues As Object()) As Integer
-        Using connection = DbProviderFactories.GetFactory("System.Data.SqlClient").CreateConnection()
-            connection.ConnectionString = Repository.ConnectionInfo
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText = sql
-                For i = 0 To namesAndValues.Length - 1 Step 2
-                    Dim parameter = command.CreateParameter()
-                    parameter.ParameterName = CStr(namesAndValues(i))
-                    parameter.Value = namesAndValues(i + 1)
-                    command.Parameters.Add(parameter)
-                Next
-                Return Convert.ToInt32(If(command.ExecuteScalar(), 0))
-            End Using
-        End Using
+        Return Example.Program.Execute(sql, namesAndValues)
     End Function
 End Module
