@@ -46,6 +46,15 @@ Public Module Program
         Console.WriteLine("17 Options: allow reset changed to " & Repository.Options.GetValueFromOptions(Keys.eRecordingAllowResetPackage))
         Repository.Options.DeleteOptionRow(Keys.eRecordingAllowResetPackage)
         Console.WriteLine("17 Options: after delete, as a number with its default: " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingAllowResetPackage))
+        Execute("INSERT INTO ePackageXML (ePackageID, FullXML) VALUES (@ePackageID, @FullXML) SELECT SCOPE_IDENTITY()", "@ePackageID", packageId, "@FullXML", "<PRIA_REQUEST><PACKAGE/></PRIA_REQUEST>")
+        Console.WriteLine("13 Stored XML: " & Repository.PackageXML.GetXmlForPackage(package))
+
+        Dim vendorId = Repository.Vendors.AddVendor(New Vendor With {.Name = "Title Co", .Code = "TC01", .CustomerId = 40, .PaymentType = 1, .Username = "titleco", .Password = "opening".Hash()})
+        Repository.Vendors.ChangeVendorPassword("s3cret", vendorId)
+        Console.WriteLine("15 Vendors: " & String.Join(", ", Repository.Vendors.GetVendors().Select(Function(v) v.Code & " " & v.Name)) &
+                          "; login with the new password: " & Repository.Vendors.AreVendorCredentialsValid("titleco", "s3cret") &
+                          ", with a wrong one: " & Repository.Vendors.AreVendorCredentialsValid("titleco", "guess"))
+
         Console.WriteLine("17 Options: enabled workflow steps " & String.Join(", ", Repository.Options.GetWorkflowEnabledSteps().Select(Function(s) s.StepOrder & " " & s.ClassInstanceName)))
     End Sub
 

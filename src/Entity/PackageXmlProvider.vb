@@ -1,16 +1,14 @@
-Imports ERecordingModule.DataAccess
-
-Namespace Entity
+Namespace DataAccess.Entity
 
     Public Class PackageXmlProvider
         Inherits APackageXmlProvider
 
 
-        Public Overrides Function GetXmlForPackage(packageId As Integer) As String
+        Public Overrides Function GetXmlForPackage(package As IRequestPackage) As String
 
-            Dim db = DataController.GetContext()
+            Dim db = Repository.GetContext()
 
-            Dim xml = (From package In db.ePackageXML Select package.FullXML).FirstOrDefault()
+            Dim xml = (From packageXml In db.ePackageXML Where packageXml.ePackageID = package.ePackageId Select packageXml.FullXML).FirstOrDefault()
 
             ' With no rows the query yields Nothing, so callers receive an empty string instead.
             If xml IsNot Nothing Then
@@ -19,6 +17,11 @@ Namespace Entity
 
             Return String.Empty
         End Function
+
+        Friend Overrides Sub RemoveXmlPackage(package As IRequestPackage)
+            Dim provider As New DataAccess.Sql.PackageXmlSqlProvider
+            provider.DeletePackagesXml(package)
+        End Sub
 
     End Class
 

@@ -1,8 +1,4 @@
-Imports System.Data.SqlClient
-Imports ERecordingModule.DataAccess
-
-
-Namespace Entity
+Namespace DataAccess.Entity
 Public Class VendorProvider
     Inherits AVendorProvider
 
@@ -16,7 +12,7 @@ Public Class VendorProvider
 
         ' FirstOrDefault yields Nothing when no username matches, and only one row is taken if
         ' usernames repeat.
-        vndr = DataController.GetContext.eVendors.Where(Function(vendor) vendor.Username = username).FirstOrDefault
+        vndr = Repository.GetContext.eVendors.Where(Function(vendor) vendor.Username = username).FirstOrDefault
 
         If Not vndr Is Nothing Then
             If vndr.Password = password.Hash Then Return True
@@ -26,17 +22,17 @@ Public Class VendorProvider
 
 
     Public Overrides Function GetVendor(ByVal code As String) As IVendor
-        Dim evendor = DataController.GetContext.eVendors.Where(Function(vendor) vendor.VendorCode = code).FirstOrDefault
+        Dim evendor = Repository.GetContext.eVendors.Where(Function(vendor) vendor.VendorCode = code).FirstOrDefault
         Return evendor.ToVendor
     End Function
 
     Public Overrides Function GetVendor(ByVal id As Integer) As IVendor
-        Dim evendor = DataController.GetContext.eVendors.Where(Function(vendor) vendor.eVendorID = id).FirstOrDefault
+        Dim evendor = Repository.GetContext.eVendors.Where(Function(vendor) vendor.eVendorID = id).FirstOrDefault
         Return evendor.ToVendor
     End Function
 
     Public Overrides Function GetVendors() As IEnumerable(Of IVendor)
-        Dim Evendors = From vendor In DataController.GetContext.eVendors
+        Dim Evendors = From vendor In Repository.GetContext.eVendors
         Dim vendorObjs As New List(Of IVendor)
         ' The query runs here, and every vendor row is converted into a list held in memory.
         For Each vendor In Evendors
@@ -50,13 +46,32 @@ Public Class VendorProvider
     ''' Writes go through the SQL provider rather than the entity context.
     ''' </summary>
     Public Overrides Function AddVendor(ByVal newVendor As IVendor) As Integer
-        Dim provider As New ERecordingModule.Sql.VendorSqlProvider
+        Dim provider As New DataAccess.Sql.VendorSqlProvider
         Return provider.AddVendor(newVendor)
     End Function
 
     Public Overrides Function ChangeVendorInfo(ByVal changedVendor As IVendor) As Boolean
-        Dim provider As New ERecordingModule.Sql.VendorSqlProvider
+        Dim provider As New DataAccess.Sql.VendorSqlProvider
         Return provider.ChangeVendorInfo(changedVendor)
+    End Function
+
+    ''' <summary>
+    ''' The vendor whose user name matches and whose stored hash is that of the password; an empty
+    ''' Vendor otherwise.
+    ''' </summary>
+    Public Overrides Function GetVendor(ByVal username As String, ByVal password As String) As IVendor
+        Dim hashed = password.Hash
+        Dim evendor = Repository.GetContext.eVendors.Where(Function(vendor) vendor.Username = username And vendor.Password = hashed).FirstOrDefault
+        Return evendor.ToVendor
+    End Function
+
+    ''' <summary>
+    ''' Stores the hash of the new password, which IsAuthenticated and AreVendorCredentialsValid
+    ''' compare with.
+    ''' </summary>
+    Public Overrides Function ChangeVendorPassword(ByVal unEncryptedPassword As String, ByVal vendorId As Integer) As Boolean
+        Dim provider As New DataAccess.Sql.VendorSqlProvider
+        Return provider.ChangeVendorPassword(unEncryptedPassword.Hash, vendorId)
     End Function
 End Class
 End Namespace

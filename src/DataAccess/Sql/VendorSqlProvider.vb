@@ -10,7 +10,7 @@ Namespace DataAccess.Sql
         End Function
 
         Friend Function ChangeVendorInfo(ByVal changedVendor As IVendor) As Boolean
-            Me.Update(UpdateString, getVendorParameters(changedVendor))
+            Return Me.Update(UpdateString, getVendorParameters(changedVendor)) > 0
 
         End Function
 
@@ -22,7 +22,7 @@ Namespace DataAccess.Sql
             Params.Add(New Parameter("@eVendorID", DbType.Int32, vendorId))
             Params.Add(New Parameter("@Password", DbType.String, encryptedPassword))
 
-            Me.Update(UpdatePasswordString, Params)
+            Return Me.Update(UpdatePasswordString, Params) > 0
 
         End Function
         ''' <summary>
