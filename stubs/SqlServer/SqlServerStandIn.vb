@@ -30,9 +30,9 @@ Public NotInheritable Class SqlServerStandIn
 
         ' The framework's own System.Data.SqlClient row cannot be replaced from a config file, so
         ' the cached provider table is changed in place.
-        Dim table = DbProviderFactories.GetFactoryClasses()
+        DbProviderFactories.GetFactoryClasses()
         Dim field = GetType(DbProviderFactories).GetField("_providerTable", BindingFlags.NonPublic Or BindingFlags.Static)
-        table = DirectCast(field.GetValue(Nothing), DataTable)
+        Dim table = DirectCast(field.GetValue(Nothing), DataTable)
         For Each row In table.Rows.Cast(Of DataRow)().Where(Function(r) CStr(r("InvariantName")) = "System.Data.SqlClient").ToList()
             table.Rows.Remove(row)
         Next

@@ -77,31 +77,30 @@ Public Class StandInConnection
 
     Private Shared ReadOnly Created As New HashSet(Of String)
     Private _sqlConnectionString As String = String.Empty
+    Private _instanceId As String = String.Empty
 
+    ''' <summary>
+    ''' Setting it names the in-process database after the string's server and database.
+    ''' </summary>
     Public Overrides Property ConnectionString As String
         Get
             Return _sqlConnectionString
         End Get
         Set(value As String)
             _sqlConnectionString = If(value, String.Empty)
-            MyBase.ConnectionString = String.Format("InstanceId={0};IsTransient=false", InstanceId)
-        End Set
-    End Property
-
-    Private ReadOnly Property InstanceId As String
-        Get
             Dim builder As New DbConnectionStringBuilder With {.ConnectionString = _sqlConnectionString}
             Dim server As Object = Nothing, database As Object = Nothing
             builder.TryGetValue("Data Source", server)
             builder.TryGetValue("Initial Catalog", database)
-            Return String.Format("{0}.{1}", server, database).Replace(";", "_").Replace("=", "_")
-        End Get
+            _instanceId = String.Format("{0}.{1}", server, database).Replace(";", "_").Replace("=", "_")
+            MyBase.ConnectionString = String.Format("InstanceId={0};IsTransient=false", _instanceId)
+        End Set
     End Property
 
     Public Overrides Sub Open()
         MyBase.Open()
         SyncLock Created
-            If Created.Add(InstanceId) AndAlso Not EffortProviderServices.Instance.DatabaseExists(Me, Nothing, SqlServerStandIn.Store) Then
+            If Created.Add(_instanceId) AndAlso Not EffortProviderServices.Instance.DatabaseExists(Me, Nothing, SqlServerStandIn.Store) Then
                 EffortProviderServices.Instance.CreateDatabase(Me, Nothing, SqlServerStandIn.Store)
             End If
         End SyncLock
