@@ -49,6 +49,27 @@ Public Module Program
         Execute("INSERT INTO ePackageXML (ePackageID, FullXML) VALUES (@ePackageID, @FullXML) SELECT SCOPE_IDENTITY()", "@ePackageID", packageId, "@FullXML", "<PRIA_REQUEST><PACKAGE/></PRIA_REQUEST>")
         Console.WriteLine("13 Stored XML: " & Repository.PackageXML.GetXmlForPackage(package))
 
+        Repository.History.CreateHistoricalRecord(package, ERecordingModule.TypeDefinition.StatusType.Received)
+        Repository.History.CreateHistoricalRecord(New HistoricalRecord With {.ePackageId = packageId, .StatusId = 2, .UserId = 2, .Details = "checked by Jo"})
+        Console.WriteLine("11 History: " & String.Join("; ", Repository.History.GetHistoricalRecord(package).Select(Function(r) r.Title & " by user " & r.UserId)))
+        package.PackageNumber = "PKG-1001"
+        package.SubmittingParty = New SubmittingParty With {.Code = "TC01"}
+        package.Status = New Status With {.Description = ERecordingModule.TypeDefinition.StatusType.Accepted}
+        Dim archive = Repository.History.ArchivePackage(package)
+        Console.WriteLine("12 XML archive: stored " & archive.AbsolutePath & ", reads back " & archive.Retrieve())
+        PackageFileArchive.Move(New ePackage With {.ePackageID = packageId, .StatusID = 4, .XMLFileName = archive.FileName, .XMLRelativePath = archive.RelativePath}, PackageFileArchive.FileProcessType.OverturnStatus)
+        package.Status.Description = ERecordingModule.TypeDefinition.StatusType.Rejected
+        Dim rejectedArchive As New PackageFileArchive(package)
+        Console.WriteLine("12 XML archive: moved to " & rejectedArchive.AbsolutePath & ", accepted copy left: " & IO.File.Exists(archive.AbsolutePath))
+        rejectedArchive.Delete()
+        Console.WriteLine("12 XML archive: after delete, exists: " & IO.File.Exists(rejectedArchive.AbsolutePath))
+
+        Dim unsigned = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Not signed", .SortOrder = 1})
+        Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Old form", .IsActive = False})
+        Console.WriteLine("14 Rejections: active reasons " & String.Join(", ", Repository.Rejections.GetRejectionReasons(ERecordingModule.TypeDefinition.ValidationFilterType.SortedActive).Select(Function(r) r.Message)))
+        Repository.Rejections.SavePackageRejections(package, New Status With {.Errors = New List(Of IRecordingError) From {New RecordingError With {.RejectionReasonId = unsigned, .Message = "page 2 unsigned", .PRIADocumentIndex = 1}}})
+        Console.WriteLine("14 Rejections: package " & packageId & ": " & String.Join(", ", Repository.Rejections.GetRejectionsForPackage(packageId).Select(Function(r) Repository.Rejections.GetRejectionReason(r.RejectionReasonId).Message & " (" & r.Message & ")")))
+
         Dim vendorId = Repository.Vendors.AddVendor(New Vendor With {.Name = "Title Co", .Code = "TC01", .CustomerId = 40, .PaymentType = 1, .Username = "titleco", .Password = "opening".Hash()})
         Repository.Vendors.ChangeVendorPassword("s3cret", vendorId)
         Console.WriteLine("15 Vendors: " & String.Join(", ", Repository.Vendors.GetVendors().Select(Function(v) v.Code & " " & v.Name)) &
