@@ -18,11 +18,64 @@ Public Module Program
         Console.WriteLine("2 Provider registry: " & Repository.Status.GetType().FullName & ", " & Repository.Options.GetType().FullName)
         Console.WriteLine("3 Clerk: " & Manager.BrateNoUser.FullName & ", cash drawer option key " & Keys.eRecordingCashDrawer)
 
-        Dim packageId = Execute("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber, SubmitterName) VALUES (@eVendorID, @StatusID, @PackageNumber, @SubmitterName) SELECT SCOPE_IDENTITY()",
-                                "@eVendorID", 1, "@StatusID", 1, "@PackageNumber", "PKG-1001", "@SubmitterName", "Title Co")
+        Dim vendorId = Repository.Vendors.AddVendor(New Vendor With {.Name = "Title Co", .Code = "TC01", .CustomerId = 40, .PaymentType = 1, .Username = "titleco", .Password = "opening".Hash()})
+        Dim otherVendorId = Repository.Vendors.AddVendor(New Vendor With {.Name = "Abstract Co", .Code = "AB02", .CustomerId = 41, .PaymentType = 1, .Username = "abstractco", .Password = "other".Hash()})
+        Console.WriteLine("4 Intake: PKG-1001 from TC01 is new: " & Repository.Packages.IsPackageNewSubmission("PKG-1001", "TC01"))
+        Dim package = NewSubmission("PKG-1001", vendorId, "TC01", Date.Now)
+        Repository.Packages.SaveNewlySubmittedPackage(package)
+        Dim packageId = package.ePackageId
+        Console.WriteLine("4 Intake: saved as package " & packageId & "; new again: " & Repository.Packages.IsPackageNewSubmission("PKG-1001", "TC01") &
+                          ", from AB02: " & Repository.Packages.IsPackageNewSubmission("PKG-1001", "AB02") & "; received: " & Repository.Packages.IsPackageStatusReceived(packageId))
+        Dim intakeArchive = Repository.History.ArchivePackage(package)
+        Repository.Packages.SaveXmlFileInformation(package, intakeArchive)
+        Console.WriteLine("4 Intake: XML archived as " & Repository.Packages.RetrievePackageFromStorage(packageId).XmlFileName)
+
+        Dim queueId = Execute("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES (@TaskName, @ReportSort, @Group, @Type) SELECT SCOPE_IDENTITY()", "@TaskName", "Review", "@ReportSort", 1, "@Group", 1, "@Type", 2)
+        Execute("INSERT INTO UserWorkflowTasks (UserID, TaskID, DefaultView) VALUES (@UserID, @TaskID, @DefaultView)", "@UserID", 1, "@TaskID", queueId, "@DefaultView", True)
+        Execute("INSERT INTO WorkflowSchemaTasks (WorkflowSchemaID, TaskID) VALUES (@WorkflowSchemaID, @TaskID)", "@WorkflowSchemaID", 1, "@TaskID", queueId)
+        Dim inQueue = NewSubmission("PKG-2001", otherVendorId, "AB02", Date.Now.AddDays(-1))
+        Repository.Packages.SaveNewlySubmittedPackage(inQueue)
+        Dim heldByOther = NewSubmission("PKG-2002", otherVendorId, "AB02", Date.Now.AddDays(-1))
+        Repository.Packages.SaveNewlySubmittedPackage(heldByOther)
+        Dim lastYear = NewSubmission("PKG-2003", otherVendorId, "AB02", Date.Now.AddYears(-1))
+        Repository.Packages.SaveNewlySubmittedPackage(lastYear)
+        For Each queued In {inQueue, heldByOther, lastYear}
+            Execute("UPDATE ePackage SET WorkflowTaskID = @WorkflowTaskID, QueueDateTime = @QueueDateTime WHERE ePackageID = @ePackageID", "@WorkflowTaskID", queueId, "@QueueDateTime", queued.DateTimeOf.Value, "@ePackageID", queued.ePackageId)
+        Next
+        Manager.BrateNoUser = New BrateNoUser("jdoe", 2, "Jo Doe", "Recording", 1, 8)
+        Repository.Checkouts.CheckOut(heldByOther)
+        Manager.BrateNoUser = New BrateNoUser("pclerk", 1, "Pat Clerk", "Recording", 1, 7)
+        Dim queueFilter As New PackageFilter With {.Pending = True, .QueueId = queueId, .User = Manager.BrateNoUser, .BeginRange = Date.Today.AddDays(-7), .EndRange = Date.Today.AddDays(1)}
+        Console.WriteLine("5 Work lists: " & queueFilter.FilterType.ToString() & " authorized " & queueFilter.IsAuthorized & ": " & String.Join(", ", Repository.Packages.GetPackagesForQueue(queueFilter).Select(Function(p) p.PackageNumber)) &
+                          "; all pending: " & String.Join(", ", Repository.Packages.GetAll(ERecordingModule.TypeDefinition.ProcessType.NoXML).Select(Function(p) p.PackageNumber)) &
+                          "; pending in my queues: " & Repository.Packages.RetrievePendingPackageCount(1) & "; Jo has packages checked out: " & Repository.Packages.UserHasUncheckedPackages(2))
+
+        Dim rejectedFirst = NewSubmission("PKG-3001", vendorId, "TC01", Date.Now.AddDays(-3))
+        Repository.Packages.SaveNewlySubmittedPackage(rejectedFirst)
+        Dim illegible = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Illegible", .SortOrder = 2})
+        rejectedFirst.Status = New Status With {.Description = ERecordingModule.TypeDefinition.StatusType.Rejected, .Errors = New List(Of IRecordingError) From {New RecordingError With {.RejectionReasonId = illegible, .Message = "page 3 illegible"}}}
+        Repository.Packages.SavePackage(rejectedFirst)
+        Dim resubmitted = NewSubmission("PKG-3001", vendorId, "TC01", Date.Now)
+        Repository.Packages.SaveNewlySubmittedPackage(resubmitted)
+        resubmitted.Status = New Status With {.Description = ERecordingModule.TypeDefinition.StatusType.Accepted}
+        Repository.Packages.SavePackage(resubmitted)
+        Dim recorded = Repository.Packages.RetrievePackage("PKG-3001", "TC01")
+        Dim rejected = Repository.Packages.RetrieveRejected("PKG-3001", "TC01")
+        Console.WriteLine("6 Vendor retrieval: recorded PKG-3001 is package " & recorded.ePackageId & " with " & recorded.OriginalXmlRequest.Length & " characters of XML; rejected one is package " &
+                          rejected.ePackageId & ": " & String.Join(", ", rejected.Status.Errors.Select(Function(e) e.Message)))
+
+        Dim viewed = Repository.Packages.GetSinglePackageForViewing(inQueue.ePackageId, New PackageConversion())
+        Console.WriteLine("7 Open for viewing: " & DataAccess.APackageProvider.GetPackageNumber(viewed.ePackageId) & " rehydrated " & viewed.IsRehydrated & ", queue manager " & (viewed.QueueManager IsNot Nothing))
+
+        Console.WriteLine("8 Reset: PKG-3001 (rejected) back to status " & New ERecordingStateController().Reset(rejectedFirst) & "; rejections left: " & Repository.Rejections.GetRejectionsForPackage(rejectedFirst.ePackageId).Count())
+        Dim receiptId = Execute("INSERT INTO Receipts (ReceiptNumber, ePackageID, Void) VALUES (@ReceiptNumber, @ePackageID, @Void) SELECT SCOPE_IDENTITY()", "@ReceiptNumber", "R-1", "@ePackageID", resubmitted.ePackageId, "@Void", False)
+        Repository.Packages.VoidedReceiptPackageProcess(receiptId)
+        Console.WriteLine("8 Void: receipt R-1 voided, its package is received again: " & Repository.Packages.IsPackageStatusReceived(resubmitted.ePackageId))
+        Repository.Packages.PurgePackage(lastYear)
+        Console.WriteLine("8 Purge: PKG-2003 left in storage: " & (DataAccess.APackageProvider.GetPackageNumber(lastYear.ePackageId) IsNot Nothing))
+
         Console.WriteLine("9 Status: package " & packageId & " is " & Repository.Status.GetPackageStatus(packageId).Description.ToString())
 
-        Dim package As New ERequestPackage(packageId, Date.Now)
         Repository.Checkouts.CheckOut(package)
         Dim state = Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package)
         Console.WriteLine("10 Checkout: held by " & state.User.FullName & " on " & state.Workstation & " until " & state.Expiration.ToString("g"))
@@ -46,14 +99,11 @@ Public Module Program
         Console.WriteLine("17 Options: allow reset changed to " & Repository.Options.GetValueFromOptions(Keys.eRecordingAllowResetPackage))
         Repository.Options.DeleteOptionRow(Keys.eRecordingAllowResetPackage)
         Console.WriteLine("17 Options: after delete, as a number with its default: " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingAllowResetPackage))
-        Execute("INSERT INTO ePackageXML (ePackageID, FullXML) VALUES (@ePackageID, @FullXML) SELECT SCOPE_IDENTITY()", "@ePackageID", packageId, "@FullXML", "<PRIA_REQUEST><PACKAGE/></PRIA_REQUEST>")
         Console.WriteLine("13 Stored XML: " & Repository.PackageXML.GetXmlForPackage(package))
 
         Repository.History.CreateHistoricalRecord(package, ERecordingModule.TypeDefinition.StatusType.Received)
         Repository.History.CreateHistoricalRecord(New HistoricalRecord With {.ePackageId = packageId, .StatusId = 2, .UserId = 2, .Details = "checked by Jo"})
         Console.WriteLine("11 History: " & String.Join("; ", Repository.History.GetHistoricalRecord(package).Select(Function(r) r.Title & " by user " & r.UserId)))
-        package.PackageNumber = "PKG-1001"
-        package.SubmittingParty = New SubmittingParty With {.Code = "TC01"}
         package.Status = New Status With {.Description = ERecordingModule.TypeDefinition.StatusType.Accepted}
         Dim archive = Repository.History.ArchivePackage(package)
         Console.WriteLine("12 XML archive: stored " & archive.AbsolutePath & ", reads back " & archive.Retrieve())
@@ -70,7 +120,6 @@ Public Module Program
         Repository.Rejections.SavePackageRejections(package, New Status With {.Errors = New List(Of IRecordingError) From {New RecordingError With {.RejectionReasonId = unsigned, .Message = "page 2 unsigned", .PRIADocumentIndex = 1}}})
         Console.WriteLine("14 Rejections: package " & packageId & ": " & String.Join(", ", Repository.Rejections.GetRejectionsForPackage(packageId).Select(Function(r) Repository.Rejections.GetRejectionReason(r.RejectionReasonId).Message & " (" & r.Message & ")")))
 
-        Dim vendorId = Repository.Vendors.AddVendor(New Vendor With {.Name = "Title Co", .Code = "TC01", .CustomerId = 40, .PaymentType = 1, .Username = "titleco", .Password = "opening".Hash()})
         Repository.Vendors.ChangeVendorPassword("s3cret", vendorId)
         Console.WriteLine("15 Vendors: " & String.Join(", ", Repository.Vendors.GetVendors().Select(Function(v) v.Code & " " & v.Name)) &
                           "; login with the new password: " & Repository.Vendors.AreVendorCredentialsValid("titleco", "s3cret") &
@@ -80,7 +129,16 @@ Public Module Program
     End Sub
 
     ''' <summary>
-    ''' Statuses, users, a vendor, an instrument type and the options a run reads.
+    ''' A received package as the host builds it from a vendor's request.
+    ''' </summary>
+    Private Function NewSubmission(ByVal number As String, ByVal vendorId As Integer, ByVal vendorCode As String, ByVal received As Date) As ERequestPackage
+        Return New ERequestPackage(received) With {.PackageNumber = number, .OriginalXmlRequest = "<PRIA_REQUEST><PACKAGE><NUMBER>" & number & "</NUMBER></PACKAGE></PRIA_REQUEST>",
+            .SubmittingParty = New SubmittingParty With {.Id = vendorId, .Code = vendorCode}, .RequestingParty = New RequestingParty With {.UnparsedName = "Ann Filer"},
+            .ReceivingParty = New ReceivingParty, .Package = New Package, .Status = New Status With {.Description = ERecordingModule.TypeDefinition.StatusType.Received}}
+    End Function
+
+    ''' <summary>
+    ''' Statuses, users, an instrument type and the options a run reads.
     ''' </summary>
     Private Sub SeedReferenceRows()
         For Each status In {1, 2, 4, 5, 6}
@@ -115,3 +173,15 @@ Public Module Program
         End Using
     End Function
 End Module
+
+''' <summary>
+''' The host's conversion of a stored package for viewing: gives it its package body.
+''' </summary>
+Public Class PackageConversion
+    Implements IConversionController
+
+    Public Sub Rehydrate(ByRef request As IRequestPackage) Implements IConversionController.Rehydrate
+        request.Package = New Package With {.Number = request.PackageNumber, .Documents = New List(Of IERecordDocument)}
+        request.IsRehydrated = True
+    End Sub
+End Class

@@ -204,7 +204,7 @@ Namespace Domain
                 Return _hasAnnotations
             End Get
             Set(value As Boolean)
-                _hasAnnotations = value
+                _isProcessed = value
             End Set
         End Property
 

@@ -1,8 +1,7 @@
-Imports System.Linq
 Imports ERecordingModule.DataAccess.DynamicQuery
 
-Namespace Entity
-Public Class PackageIdQuery
+Namespace DataAccess.Entity
+Friend Class PackageIdQuery
     Inherits QueryWrapper(Of PackageQueryRepository)
 
     Private _packageId As Int32 = 0
@@ -15,8 +14,8 @@ Public Class PackageIdQuery
     ''' <summary>
     ''' Narrows the wrapped component's query, so this condition is added to any it already applies.
     ''' </summary>
-    Public Overrides Function Query() As System.Linq.IQueryable(Of PackageQueryRepository)
-        Dim qry = MyBase.Query()
+    Public Overrides Function Query(ByVal dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
+        Dim qry = MyBase.Query(dbContext)
 
         ' Exact match on the package id.
         Return qry.Where(Function(data) data.Package.ePackageID = Me._packageId)

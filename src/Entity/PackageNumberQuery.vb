@@ -1,8 +1,7 @@
-Imports System.Linq
 Imports ERecordingModule.DataAccess.DynamicQuery
 
-Namespace Entity
-Public Class PackageNumberQuery
+Namespace DataAccess.Entity
+Friend Class PackageNumberQuery
     Inherits QueryWrapper(Of PackageQueryRepository)
 
     Private _packageNumber As String = String.Empty
@@ -14,8 +13,8 @@ Public Class PackageNumberQuery
     ''' <summary>
     ''' Narrows the wrapped component's query rather than replacing it.
     ''' </summary>
-    Public Overrides Function Query() As System.Linq.IQueryable(Of PackageQueryRepository)
-        Dim qry = MyBase.Query()
+    Public Overrides Function Query(ByVal dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
+        Dim qry = MyBase.Query(dbContext)
 
         ' Whole-string equality, so a partial package number will not match.
         Return qry.Where(Function(data) data.Package.PackageNumber = Me._packageNumber)

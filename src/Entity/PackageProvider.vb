@@ -1,6 +1,7 @@
-Imports ERecordingModule.DataAccess
+Imports ERecordingModule.DataAccess.DynamicQuery
+Imports ERecordingModule.TypeDefinition
 
-Namespace Entity
+Namespace DataAccess.Entity
 
     Partial Public Class PackageProvider
         Inherits APackageProvider
@@ -12,7 +13,7 @@ Namespace Entity
         ''' </summary>
         Public Overrides Function IsPackageNewSubmission(packageNumber As String, vendorCode As String) As Boolean
 
-            Using db = DataController.GetContext()
+            Using db = Repository.GetContext()
 
                 Dim doc = (From pack In db.ePackage
                            Join v In db.eVendors On pack.eVendorID Equals v.eVendorID
@@ -30,33 +31,180 @@ Namespace Entity
 
         Public Overrides Function SavePackage(package As IRequestPackage) As Boolean
 
-            Dim provider As ERecordingModule.Sql.PackageProvider = New ERecordingModule.Sql.PackageProvider()
+            Dim provider As DataAccess.Sql.PackageProvider = New DataAccess.Sql.PackageProvider()
 
             Return provider.SavePackage(package)
         End Function
 
-        Public Overrides Function RetrievePackage(packageId As String) As Interfaces.IRequestPackage
-
-            Return getSingleRequest(packageId)
+        Public Overrides Function SaveNewlySubmittedPackage(package As IRequestPackage) As Boolean
+            Return New DataAccess.Sql.PackageProvider().SaveNewlySubmittedPackage(package)
         End Function
 
-        Public Overrides Function RetrieveRejected(packageId As String) As Interfaces.IRequestPackage
-            Return getSingleRequest(packageId)
+        ''' <summary>
+        ''' Takes the archive's file name and relative path onto the package and its row.
+        ''' </summary>
+        Public Overrides Function SaveXmlFileInformation(package As IRequestPackage, archiver As PackageFileArchive) As Boolean
+            package.XmlFileName = archiver.FileName
+            package.XmlRelativePath = archiver.RelativePath
+            Return New DataAccess.Sql.PackageProvider().SaveXmlFileInformation(package)
         End Function
+
+        Public Overrides Function IsPackageStatusReceived(ePackageId As Integer) As Boolean
+            Using db = Repository.GetContext()
+                Return db.ePackage.Any(Function(pack) pack.ePackageID = ePackageId And pack.StatusID = StatusType.Received)
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' The latest recorded (accepted) package with this number from this vendor.
+        ''' </summary>
+        Public Overrides Function RetrievePackage(packageNumber As String, vendorCode As String) As IRequestPackage
+
+            Return getSingleRequest(packageNumber, vendorCode, StatusType.Accepted)
+        End Function
+
+        ''' <summary>
+        ''' The latest rejected package with this number from this vendor, its rejections in its status.
+        ''' </summary>
+        Public Overrides Function RetrieveRejected(packageNumber As String, vendorCode As String) As IRequestPackage
+            Return getSingleRequest(packageNumber, vendorCode, StatusType.Rejected)
+        End Function
+
+        Public Overrides Function RetrievePackageFromStorage(packageId As Integer) As IRequestPackage
+            Return getRequests(New PackageIdQuery(New PackageQueryWithoutXml, packageId), True).FirstOrDefault
+        End Function
+
+        Public Overrides Function GetSinglePackageForQueue(packageId As Integer) As IRequestPackage
+            Return RetrievePackageFromStorage(packageId)
+        End Function
+
+        ''' <summary>
+        ''' The packages of the filter's kind that no other user has checked out, oldest in its queue first.
+        ''' </summary>
+        Public Overrides Function GetPackagesForQueue(filter As PackageFilter) As IEnumerable(Of IRequestPackage)
+            Return getRequests(New PackageQueryFiltered(New PackageQueryWithoutXml, filter), False)
+        End Function
+
+        Public Overrides Function RetrievePendingPackageCount() As Integer
+            Return GetAll(ProcessType.NoXML).Count
+        End Function
+
+        ''' <summary>
+        ''' The pending packages, not checked out by another user, in the queues the user may work;
+        ''' the request is not counted.
+        ''' </summary>
+        Public Overrides Function RetrievePendingPackageCount(userID As Integer, Optional request As IRequestPackage = Nothing) As Integer
+            Dim queues = Repository.Workflows.GetUsersQueues(New BrateNoUser(String.Empty, userID, String.Empty, String.Empty, 0, 0)).Select(Function(queue) queue.Id).ToList
+            Return GetAll(ProcessType.NoXML).Where(Function(package) package.CurrentQueueId.HasValue AndAlso queues.Contains(package.CurrentQueueId.Value) AndAlso
+                                                                  (request Is Nothing OrElse package.ePackageId <> request.ePackageId)).Count
+        End Function
+
+        Public Overrides Function UserHasUncheckedPackages(userId As Integer) As Boolean
+            Using db = Repository.GetContext()
+                Dim now = Date.Now
+                Return db.Checkouts.Any(Function(state) state.UserId = userId And state.ItemType = EventItemTypes.eRecording And state.CheckedOut And state.Expiration > now)
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' The first queue of the main document's instrument type, or 0 when it has none.
+        ''' </summary>
+        Public Overrides Function GetStartingWorkflowId(package As IRequestPackage) As Integer
+            Dim document = package.FindDocuments.FirstOrDefault
+            If document Is Nothing Then Return 0
+            Dim queue = New DataAccess.Sql.WorkflowSqlProvider().GetQueuesForInstrumentType(document.InstrumentCode).FirstOrDefault
+            Return If(queue Is Nothing, 0, queue.Id)
+        End Function
+
+        ''' <summary>
+        ''' Back to Received in its starting queue: rejections, images and the archived XML file are
+        ''' removed. Returns the status id.
+        ''' </summary>
+        Public Overrides Function ResetPackage(package As IRequestPackage) As Integer
+            If Not String.IsNullOrEmpty(package.XmlFileName) AndAlso package.Status.Description <> StatusType.Received Then
+                Dim archive As New PackageFileArchive(package)
+                archive.Delete()
+            End If
+            Repository.Rejections.RemoveRejectionsForPackage(package)
+            Repository.Images.RemovePackageImages(package.PackageNumber, True)
+            Dim startingQueue = GetStartingWorkflowId(package)
+            Call New DataAccess.Sql.PackageProvider().ChangeStatusAndQueue(package.ePackageId, StatusType.Received, If(startingQueue > 0, CType(startingQueue, Integer?), Nothing))
+            package.Status = New Status With {.Description = StatusType.Received}
+            package.CurrentQueueId = If(startingQueue > 0, CType(startingQueue, Integer?), Nothing)
+            Return StatusType.Received
+        End Function
+
+        ''' <summary>
+        ''' The package recorded on the voided receipt is reset, and the receipt marked void.
+        ''' </summary>
+        Public Overrides Sub VoidedReceiptPackageProcess(receiptId As Integer)
+            Dim packageId As Integer?
+            Using db = Repository.GetContext()
+                packageId = db.Receipts.Where(Function(receipt) receipt.ReceiptID = receiptId).Select(Function(receipt) receipt.ePackageID).FirstOrDefault
+            End Using
+            If packageId.HasValue Then
+                Dim package = RetrievePackageFromStorage(packageId.Value)
+                If package IsNot Nothing Then
+                    ResetPackage(package)
+                    Repository.History.CreateHistoricalRecord(package, StatusType.Reset)
+                End If
+            End If
+            Call New DataAccess.Sql.PackageProvider().VoidReceipt(receiptId)
+        End Sub
+
+        ''' <summary>
+        ''' Removes the package with its XML, history, checkout, rejections and images.
+        ''' </summary>
+        Public Overrides Sub PurgePackage(requestPackage As IRequestPackage)
+            Repository.PackageXML.RemoveXmlPackage(requestPackage)
+            Repository.History.RemoveHistoryForPackage(requestPackage)
+            Repository.Checkouts.CheckIn(requestPackage)
+            Repository.Rejections.RemoveRejectionsForPackage(requestPackage)
+            Repository.Images.RemovePackageImages(requestPackage.PackageNumber)
+            Call New DataAccess.Sql.PackageProvider().DeletePackage(requestPackage.ePackageId)
+        End Sub
 
 
         ''' <summary>
         ''' Any other process type yields Nothing, so callers must check the result before
         ''' enumerating it.
         ''' </summary>
-        Public Overrides Function GetAll(type As ProcessType) As IEnumerable(Of Interfaces.IRequestPackage)
+        Public Overrides Function GetAll(type As ProcessType) As IEnumerable(Of IRequestPackage)
             Select Case type
-                Case ProcessType.FilesFound
-                    Return getAllWithXml()
-                Case ProcessType.FilesAdded
-                    Return getAllWithoutXML()
+                Case ProcessType.WithXML
+                    Return getRequests(New PackageQueryByStatusOfNotAccepted(New PackageQueryWithoutXml), True)
+                Case ProcessType.NoXML
+                    Return getRequests(New PackageQueryByStatusOfNotAccepted(New PackageQueryWithoutXml), False)
             End Select
             Return Nothing
+        End Function
+
+        Private Function getSingleRequest(packageNumber As String, vendorCode As String, status As StatusType) As IRequestPackage
+            Dim query = New PackageVendorQuery(New PackageNumberQuery(New PackageQueryWithoutXml, packageNumber), vendorCode)
+            Return getRequests(query, True, False).Where(Function(package) package.Status.Description = status).OrderByDescending(Function(package) package.ePackageId).FirstOrDefault
+        End Function
+
+        ''' <summary>
+        ''' Runs the query, leaving out packages that another user holds checked out unless asked not
+        ''' to, in queue order, and builds the packages, with their stored XML when asked.
+        ''' </summary>
+        Private Function getRequests(query As QueryComponent(Of PackageQueryRepository), withXml As Boolean, Optional notCheckedOut As Boolean = True) As List(Of IRequestPackage)
+            Dim results As New List(Of IRequestPackage)
+            Using db = Repository.GetContext()
+                Dim rows = query.Query(db)
+                If rows Is Nothing Then Return results
+                Dim now = Date.Now, userId = Manager.BrateNoUser.UserID
+                If notCheckedOut Then
+                    rows = rows.Where(Function(row) Not db.Checkouts.Any(Function(state) state.ItemID = row.Package.ePackageID And state.ItemType = EventItemTypes.eRecording And
+                                                                                       state.Expiration > now And state.UserId <> userId))
+                End If
+                For Each row In rows.OrderBy(Function(item) item.QueueDateTime).ThenBy(Function(item) item.Package.ePackageID).ToList
+                    Dim packageId = row.Package.ePackageID
+                    Dim xml = If(withXml, db.ePackageXML.Where(Function(stored) stored.ePackageID = packageId).FirstOrDefault, Nothing)
+                    results.Add(populateRequest(row.Package, xml, row.Status, row.Rejections, row.Vendor))
+                Next
+            End Using
+            Return results
         End Function
 
         ''' <summary>
@@ -69,8 +217,9 @@ Namespace Entity
             Dim prime As IRequestPackage = Nothing
 
             If request IsNot Nothing Then
-                prime = New ERequestPackage(request.ePackageID)
-                prime.DateTimeOf = request.DateTimeReceived
+                prime = New ERequestPackage(request.ePackageID, request.DateTimeReceived)
+                prime.CurrentQueueId = request.WorkflowTaskID
+                prime.QueueDateTime = request.QueueDateTime
                 ' This holds the vendor ID from the package row.
                 prime.InternalAcctId = request.eVendorID
                 prime.XmlFileName = request.XMLFileName
@@ -79,7 +228,7 @@ Namespace Entity
                 prime.SubmitterName = request.SubmitterName
 
                 If vendor IsNot Nothing Then
-                    prime.SubmittingParty = New SubmittingParty() With {.UparsedName = vendor.VendorName}
+                    prime.SubmittingParty = New SubmittingParty() With {.Id = vendor.eVendorID, .Code = vendor.VendorCode, .UnparsedName = vendor.VendorName, .CustomerId = vendor.CustomerID}
                 End If
 
                 If xml IsNot Nothing Then
@@ -88,12 +237,10 @@ Namespace Entity
 
                 ' CType on an enum does not check the value, so a status ID with no matching
                 ' StatusType is still kept.
-                prime.Status = New Classes.Status() With {.Description = CType(packageStatus.StatusID, Classes.StatusType)}
+                prime.Status = New Status() With {.Description = CType(packageStatus.StatusID, StatusType)}
 
-                ' Each rejection row adds one error carrying its text, in enumeration order.
-                For Each rej As ePackageRejections In rejections
-                    prime.Status.Errors.Add(New RecordingError() With {.Message = rej.eRejectionText})
-                Next
+                ' Each rejection row adds one error carrying its text and reason, in enumeration order.
+                prime.Status.Errors.AddRange(Repository.Rejections.ConvertData(rejections))
             End If
 
             Return prime

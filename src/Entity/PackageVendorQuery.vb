@@ -1,7 +1,6 @@
-Imports System.Linq
 Imports ERecordingModule.DataAccess.DynamicQuery
-Namespace Entity
-Public Class PackageVendorQuery
+Namespace DataAccess.Entity
+Friend Class PackageVendorQuery
     Inherits QueryWrapper(Of PackageQueryRepository)
 
     Private _vendorCode As String = String.Empty
@@ -11,8 +10,8 @@ Public Class PackageVendorQuery
     End Sub
 
 
-    Public Overrides Function Query() As System.Linq.IQueryable(Of PackageQueryRepository)
-        Dim qry = MyBase.Query()
+    Public Overrides Function Query(ByVal dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
+        Dim qry = MyBase.Query(dbContext)
 
         ' Matches the vendor by its code string, not by id, on top of the wrapped query's
         ' conditions.

@@ -1,8 +1,6 @@
-Imports System.Data.SqlClient
-Imports ERecordingModule.DataAccess
-Imports System.Data
+Imports ERecordingModule.TypeDefinition
 
-Namespace Sql
+Namespace DataAccess.Sql
 Public Class PackageProvider
     Inherits ADataHelper
 
@@ -24,24 +22,56 @@ Public Class PackageProvider
                 ChangePackage(package)
                 ' Rejections are keyed by the existing package id, so they are written after the
                 ' package row is updated.
-                DataController.Rejections.SavePackageRejections(package.ePackageId, package.Status)
-                If package.Status.Description = StatusType.Recorded Then
-                    'if the package is in 'recorded' status then archive it
-                    DataController.History.ArchivePackage(package)
+                Repository.Rejections.SavePackageRejections(package, package.Status)
+                If package.Status.Description = StatusType.Accepted Then
+                    'if the package is in 'recorded' (accepted) status then archive it
+                    Repository.History.ArchivePackage(package)
                 End If
 
             Else ' new package... just insert it
-                Dim id = InsertPackage(package)
-                ' The XML row is keyed by the identity returned from the insert, so it has to
-                ' follow InsertPackage.
-                SavePackageXML(id, package.OriginalXmlRequest)
+                Return SaveNewlySubmittedPackage(package)
             End If
 
         Else
             Return False
         End If
 
+        Return True
     End Function
+
+    ''' <summary>
+    ''' Inserts the package and its XML; the package takes the new id.
+    ''' </summary>
+    Public Function SaveNewlySubmittedPackage(ByVal package As IRequestPackage) As Boolean
+        Dim id = InsertPackage(package)
+        ' The XML row is keyed by the identity returned from the insert, so it has to
+        ' follow InsertPackage.
+        package.ePackageId = id
+        Return SavePackageXML(id, package.OriginalXmlRequest)
+    End Function
+
+    Friend Function SaveXmlFileInformation(ByVal package As IRequestPackage) As Boolean
+        Return Update("UPDATE ePackage SET XMLRelativePath = @XMLRelativePath, XMLFileName = @XMLFileName WHERE ePackageID = @ePackageID",
+                      New List(Of IDbDataParameter) From {New Parameter("@XMLRelativePath", DbType.String, package.XmlRelativePath), New Parameter("@XMLFileName", DbType.String, package.XmlFileName),
+                                                          New Parameter("@ePackageID", DbType.Int32, package.ePackageId)}) > 0
+    End Function
+
+    ''' <summary>
+    ''' Sets the status and the queue (Nothing for none) of a package, and the time it entered that queue.
+    ''' </summary>
+    Friend Sub ChangeStatusAndQueue(ByVal ePackageId As Integer, ByVal status As StatusType, ByVal queueId As Integer?)
+        Update("UPDATE ePackage SET StatusID = @StatusID, WorkflowTaskID = @WorkflowTaskID, QueueDateTime = @QueueDateTime WHERE ePackageID = @ePackageID",
+               New List(Of IDbDataParameter) From {New Parameter("@StatusID", DbType.Int32, status), New Parameter("@WorkflowTaskID", DbType.Int32, queueId),
+                                                   New Parameter("@QueueDateTime", DbType.DateTime, If(queueId.HasValue, CType(Date.Now, Date?), Nothing)), New Parameter("@ePackageID", DbType.Int32, ePackageId)})
+    End Sub
+
+    Friend Sub DeletePackage(ByVal ePackageId As Integer)
+        Delete("DELETE FROM ePackage WHERE ePackageID = @ePackageID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", DbType.Int32, ePackageId)})
+    End Sub
+
+    Friend Sub VoidReceipt(ByVal receiptId As Integer)
+        Update("UPDATE Receipts SET Void = @Void WHERE ReceiptID = @ReceiptID", New List(Of IDbDataParameter) From {New Parameter("@Void", DbType.Boolean, True), New Parameter("@ReceiptID", DbType.Int32, receiptId)})
+    End Sub
 
     ''' <summary>
     ''' Insert a new eRecording package into the db (only call this for new packages)
@@ -63,7 +93,7 @@ Public Class PackageProvider
     ''' <returns></returns>
     ''' <remarks></remarks>
     Protected Function ChangePackage(ByVal package As IRequestPackage) As Boolean
-        Update("UPDATE ePackage SET eVendorID = @eVendorID, StatusID = @StatusID, PackageNumber = @PackageNumber, SubmitterName = @SubmitterName, DateTimeReceived = @DateTimeReceived, XMLRelativePath = @XMLRelativePath, XMLFileName = @XMLFileName WHERE ePackageID = @ePackageID", getPackageParameters(package))
+        Return Update("UPDATE ePackage SET eVendorID = @eVendorID, StatusID = @StatusID, PackageNumber = @PackageNumber, SubmitterName = @SubmitterName, DateTimeReceived = @DateTimeReceived, XMLRelativePath = @XMLRelativePath, XMLFileName = @XMLFileName WHERE ePackageID = @ePackageID", getPackageParameters(package)) > 0
     End Function
 
     ''' <summary>
@@ -76,8 +106,8 @@ Public Class PackageProvider
     Protected Function SavePackageXML(ByVal ePackageId As Integer, ByVal xml As String) As Boolean
         Dim id As Integer
         Dim pars As New List(Of IDbDataParameter)
-        pars.Add(New ERecordingModule.DataAccess.Parameter("@ePackageID", DbType.Int32, ePackageId))
-        pars.Add(New ERecordingModule.DataAccess.Parameter("@FullXML", DbType.String, xml))
+        pars.Add(New Parameter("@ePackageID", DbType.Int32, ePackageId))
+        pars.Add(New Parameter("@FullXML", DbType.String, xml))
         id = Insert(Of Integer)("INSERT INTO ePackageXML (ePackageID, FullXML) VALUES (@ePackageID, @FullXML) SELECT SCOPE_IDENTITY()", pars)
 
         ' A positive identity means the XML row was inserted.
@@ -101,15 +131,15 @@ Public Class PackageProvider
         Dim params As New List(Of IDbDataParameter)
         ' The same parameter set serves insert and update, and the insert text does not use
         ' @ePackageID.
-        params.Add(New ERecordingModule.DataAccess.Parameter("@ePackageID", DbType.Int32, package.ePackageId))
-        params.Add(New ERecordingModule.DataAccess.Parameter("@eVendorID", DbType.Int32, package.SubmittingParty.Id))
-        params.Add(New ERecordingModule.DataAccess.Parameter("@StatusID", DbType.Int32, package.Status.Description))
-        params.Add(New ERecordingModule.DataAccess.Parameter("@PackageNumber", DbType.String, package.Package.Id))
-        params.Add(New ERecordingModule.DataAccess.Parameter("@SubmitterName", DbType.String, package.RequestingParty.UparsedName))
+        params.Add(New Parameter("@ePackageID", DbType.Int32, package.ePackageId))
+        params.Add(New Parameter("@eVendorID", DbType.Int32, package.SubmittingParty.Id))
+        params.Add(New Parameter("@StatusID", DbType.Int32, package.Status.Description))
+        params.Add(New Parameter("@PackageNumber", DbType.String, package.PackageNumber))
+        params.Add(New Parameter("@SubmitterName", DbType.String, package.RequestingParty.UnparsedName))
         ' When the package has no time of its own, the local time of saving is stored instead.
-        params.Add(New ERecordingModule.DataAccess.Parameter("@DateTimeReceived", DbType.DateTime, If(package.DateTimeOf.HasValue, package.DateTimeOf.Value, Date.Now)))
-        params.Add(New ERecordingModule.DataAccess.Parameter("@XMLRelativePath", DbType.String, package.XmlRelativePath))
-        params.Add(New ERecordingModule.DataAccess.Parameter("@XMLFileName", DbType.String, package.XmlFileName))
+        params.Add(New Parameter("@DateTimeReceived", DbType.DateTime, If(package.DateTimeOf.HasValue, package.DateTimeOf.Value, Date.Now)))
+        params.Add(New Parameter("@XMLRelativePath", DbType.String, package.XmlRelativePath))
+        params.Add(New Parameter("@XMLFileName", DbType.String, package.XmlFileName))
         Return params
     End Function
 

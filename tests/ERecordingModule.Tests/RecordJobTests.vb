@@ -28,26 +28,19 @@ Public Class RecordJobTests
             .PackageNumber = "ARCH-1", .OriginalXmlRequest = "<PRIA_REQUEST><PACKAGE/></PRIA_REQUEST>",
             .SubmittingParty = New SubmittingParty With {.Code = "TC01"},
             .Status = New Status With {.Description = TypeDefinition.StatusType.Accepted}}
-        Dim root = IO.Path.Combine(IO.Path.GetTempPath(), "erecording-tests-" & Guid.NewGuid().ToString("N"))
-        TestDatabase.Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", "resource_path", "@OptionValue", root)
-        Try
-            Dim archive = Repository.History.ArchivePackage(package)
-            Assert.Equal("ARCH-1_TC01.xml", archive.FileName)
-            Assert.True(IO.File.Exists(archive.AbsolutePath))
+        Dim archive = Repository.History.ArchivePackage(package)
+        Assert.Equal("ARCH-1_TC01.xml", archive.FileName)
+        Assert.True(IO.File.Exists(archive.AbsolutePath))
 
-            PackageFileArchive.Move(New ePackage With {.ePackageID = package.ePackageId, .StatusID = 4, .XMLFileName = archive.FileName, .XMLRelativePath = archive.RelativePath},
-                                    PackageFileArchive.FileProcessType.OverturnStatus)
-            Assert.False(IO.File.Exists(archive.AbsolutePath))
-            package.Status.Description = TypeDefinition.StatusType.Rejected
-            Dim rejected As New PackageFileArchive(package)
-            Assert.EndsWith("Rejected\2026\Mar\09\ARCH-1_TC01.xml", rejected.AbsolutePath)
-            Assert.Equal(XElement.Parse(package.OriginalXmlRequest).ToString(), rejected.Retrieve())
-            rejected.Delete()
-            Assert.Equal(String.Empty, rejected.Retrieve())
-        Finally
-            TestDatabase.Execute("DELETE FROM Options WHERE OptionKey = @OptionKey", "@OptionKey", "resource_path")
-            If IO.Directory.Exists(root) Then IO.Directory.Delete(root, True)
-        End Try
+        PackageFileArchive.Move(New ePackage With {.ePackageID = package.ePackageId, .StatusID = 4, .XMLFileName = archive.FileName, .XMLRelativePath = archive.RelativePath},
+                                PackageFileArchive.FileProcessType.OverturnStatus)
+        Assert.False(IO.File.Exists(archive.AbsolutePath))
+        package.Status.Description = TypeDefinition.StatusType.Rejected
+        Dim rejected As New PackageFileArchive(package)
+        Assert.EndsWith("Rejected\2026\Mar\09\ARCH-1_TC01.xml", rejected.AbsolutePath)
+        Assert.Equal(XElement.Parse(package.OriginalXmlRequest).ToString(), rejected.Retrieve())
+        rejected.Delete()
+        Assert.Equal(String.Empty, rejected.Retrieve())
     End Sub
 
     <Fact>

@@ -24,7 +24,13 @@ Public Module TestDatabase
         Execute("INSERT INTO Instruments (Code, Name, Active, eRecord, HasLabelsDefined) VALUES (@Code, @Name, @Active, @eRecord, @HasLabelsDefined)",
                 "@Code", "REL", "@Name", "Release", "@Active", False, "@eRecord", True, "@HasLabelsDefined", False)
         Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.eRecordingCashDrawer, "@OptionValue", "7")
+        Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.BrateNoResourcePath, "@OptionValue", ResourcePath)
     End Sub
+
+    ''' <summary>
+    ''' The file store (option resource_path) of this test run.
+    ''' </summary>
+    Public ReadOnly ResourcePath As String = IO.Path.Combine(IO.Path.GetTempPath(), "erecording-tests-" & Guid.NewGuid().ToString("N"))
 
     Public Sub UseClerk(ByVal id As Integer)
         Manager.BrateNoUser = New BrateNoUser("clerk" & id, id, "Clerk " & id, "Recording", 1, id)

@@ -1,7 +1,6 @@
 Imports ERecordingModule.Domain
 Imports ERecordingModule.DataAccess.DynamicQuery
 Imports ERecordingModule.TypeDefinition
-Imports ERecordingModule.DataAccess.EntityExtensions.eRecording
 Imports System.Linq.Expressions
 
 Namespace DataAccess.Entity
@@ -29,34 +28,34 @@ Namespace DataAccess.Entity
         ''' </summary>
         Public Overrides Function Query(dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
             Select Case _filter.FilterType
-                Case PackageFilterType.Available
+                Case PackageFilterType.AcceptedOnly
                     Return MyBase.Query(dbContext).Where(Function(data) data.Status.StatusID = 2)
-                Case PackageFilterType.CheckedOut
+                Case PackageFilterType.PendingOnly
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1)
-                Case PackageFilterType.InProgress
+                Case PackageFilterType.RejectedOnly
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 4)
-                Case PackageFilterType.CompletedAndApproved
+                Case PackageFilterType.AcceptedWithinRange
                     ' Both date bounds are inclusive. BeginRange and EndRange must hold values
                     ' when the query runs. Packages with no received date never match.
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 2 _
                         And r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                         And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
-                Case PackageFilterType.Completed
+                Case PackageFilterType.PendingWithinRange
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1 _
                        And r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
-                Case PackageFilterType.Approved
+                Case PackageFilterType.RejectedWithinRange
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 4 _
                        And r.Package.DateTimeReceived.Value <= _filter.EndRange _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
-                Case PackageFilterType.DateRange
+                Case PackageFilterType.RangeOnly
                     Return MyBase.Query(dbContext).Where(Function(r) r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
-                Case PackageFilterType.Rejected
+                Case PackageFilterType.PendingInQueue
                     ' Only packages whose workflow task matches the filter's queue are kept.
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1 _
                        And r.Package.WorkflowTaskID = _filter.QueueId)
-                Case PackageFilterType.ClosedAndUnapproved
+                Case PackageFilterType.PendingWithinRangeInQueue
                     Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1 _
                        And r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?) _

@@ -18,6 +18,10 @@ Public Class ImageSqlProvider
         End If
     End Sub
 
+    Friend Sub DeletePackageImages(ByVal ePackageId As Integer)
+        Delete("DELETE FROM ePackageImages WHERE ePackageID = @ePackageID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", DbType.Int32, ePackageId)})
+    End Sub
+
     Private Function GetImageParameters(ByVal embeddedDocument As IEmbeddedDocument) As List(Of IDbDataParameter)
         Dim parameters = New List(Of IDbDataParameter) From {
             New Parameter("@ID", DbType.Int32, embeddedDocument.Id),
