@@ -126,6 +126,53 @@ Public Module Program
                           ", with a wrong one: " & Repository.Vendors.AreVendorCredentialsValid("titleco", "guess"))
 
         Console.WriteLine("17 Options: enabled workflow steps " & String.Join(", ", Repository.Options.GetWorkflowEnabledSteps().Select(Function(s) s.StepOrder & " " & s.ClassInstanceName)))
+
+        Dim recordedQueueId = Execute("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES (@TaskName, @ReportSort, @Group, @Type) SELECT SCOPE_IDENTITY()", "@TaskName", "Recorded", "@ReportSort", 99, "@Group", 9, "@Type", 2)
+        Execute("INSERT INTO WorkflowSchemaTasks (WorkflowSchemaID, TaskID) VALUES (@WorkflowSchemaID, @TaskID)", "@WorkflowSchemaID", 1, "@TaskID", recordedQueueId)
+        For Each item In {("Fees are correct", 1), ("Helper images match", 2)}
+            Dim itemId = Execute("INSERT INTO ActionItems (Title, Active, Sort, Type) VALUES (@Title, @Active, @Sort, @Type) SELECT SCOPE_IDENTITY()", "@Title", item.Item1, "@Active", True, "@Sort", item.Item2, "@Type", item.Item2)
+            Execute("INSERT INTO WorkflowTaskActionItems (TaskID, ActionItemID) VALUES (@TaskID, @ActionItemID)", "@TaskID", queueId, "@ActionItemID", itemId)
+        Next
+        Console.WriteLine("18 Review checklist: queue Review: " & String.Join(", ", Repository.ValidationActions.GetAllItemsByQueue(queueId, True).Select(Function(a) a.Title)) &
+                          "; default: " & String.Join(", ", Repository.ValidationActions.GetDefaultItemsForDocument().Select(Function(a) a.Title)) &
+                          "; with helper images: " & String.Join(", ", Repository.ValidationActions.GetItemsForDocumentWithHelper().Select(Function(a) a.Title)))
+
+        Dim deed = NewSubmission("PKG-4001", vendorId, "TC01", Date.Now)
+        deed.Package = New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.InstrumentCode = "WD"}}}
+        Repository.Packages.SaveNewlySubmittedPackage(deed)
+        Repository.Workflows.InitializeQueueManagerForPackage(deed)
+        Console.WriteLine("19 Queues: PKG-4001 starts in " & deed.QueueManager.CurrentQueue.Name & " with " & String.Join(", ", deed.QueueManager.CurrentItemsAvailable.Single().ActionItems.Select(Function(a) a.Title)) &
+                          "; Pat may work it: " & Repository.Workflows.IsUserAuthorizedForQueue(queueId, 1) & ", Jo: " & Repository.Workflows.IsUserAuthorizedForQueue(queueId, 2) &
+                          "; Pat's queues: " & String.Join(", ", Repository.Workflows.GetUsersQueues(Manager.BrateNoUser).Select(Function(q) q.Name)) & ", default " & Repository.Workflows.UsersDefaultQueue(Manager.BrateNoUser).Name)
+
+        For Each [step] In {"RejectPackage", "CreateReceipt", "ChangeStatus", "ArchiveXML", "CloseTab"}.Select(Function(name, i) (name, i + 1))
+            Dim stepId = Execute("INSERT INTO WorkflowSteps (Name, ClassInstanceName, IsUserDefined) VALUES (@Name, @ClassInstanceName, @IsUserDefined) SELECT SCOPE_IDENTITY()", "@Name", [step].name, "@ClassInstanceName", "ERecordingModule.Workflow." & [step].name, "@IsUserDefined", False)
+            Execute("INSERT INTO WorkflowTaskSteps (TaskID, StepID, StepOrder, Enabled) VALUES (@TaskID, @StepID, @StepOrder, @Enabled)", "@TaskID", queueId, "@StepID", stepId, "@StepOrder", [step].Item2, "@Enabled", True)
+        Next
+        Dim controller As New ERecordingStateController With {
+            .CreateReceiptCallback = Function(e)
+                                         Console.WriteLine("20 Run the workflow: event receipt needed for " & e.RequestPackage.PackageNumber & ", cash drawer " & e.CashDrawer & ", department " & e.Department)
+                                         Return True
+                                     End Function,
+            .SendStatusCallback = Sub(e) Console.WriteLine("20 Run the workflow: event status of " & e.Item.PackageNumber & " is " & e.Item.Status.Description.ToString()),
+            .CloseTabCallback = Sub() Console.WriteLine("20 Run the workflow: event close tab")}
+        Console.WriteLine("20 Run the workflow: PKG-4001 " & controller.Process(deed).ToString() & ", archived as " & deed.XmlFileName)
+        Dim faulty = NewSubmission("PKG-4002", vendorId, "TC01", Date.Now)
+        faulty.Package = New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.InstrumentCode = "WD"}}}
+        Repository.Packages.SaveNewlySubmittedPackage(faulty)
+        Repository.Workflows.InitializeQueueManagerForPackage(faulty)
+        faulty.Status.Errors.Add(New RecordingError With {.RejectionReasonId = unsigned, .Message = "grantor did not sign"})
+        Console.WriteLine("20 Run the workflow: PKG-4002 with an error " & controller.Process(faulty).ToString() & ", status " & faulty.Status.Description.ToString())
+        controller.CreateReceiptCallback = Function(e) As Boolean
+                                               Throw New InvalidOperationException("the cash drawer is closed")
+                                           End Function
+        Dim unpaid = NewSubmission("PKG-4003", vendorId, "TC01", Date.Now)
+        unpaid.Package = New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.InstrumentCode = "WD"}}}
+        Repository.Packages.SaveNewlySubmittedPackage(unpaid)
+        Repository.Workflows.InitializeQueueManagerForPackage(unpaid)
+        Console.WriteLine("20 Run the workflow: PKG-4003 " & controller.Process(unpaid).ToString() & ": " & controller.Messages.Last() & "; status stays " & unpaid.Status.Description.ToString())
+        unpaid.QueueManager.MoveToNextQueue()
+        Console.WriteLine("19 Queues: PKG-4003 moved on to " & unpaid.QueueManager.CurrentQueue.Name & " (queue " & unpaid.CurrentQueueId & ")")
     End Sub
 
     ''' <summary>

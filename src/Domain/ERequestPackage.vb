@@ -326,7 +326,7 @@ Namespace Domain
         End Sub
 
         Public Function GetStartingWorkflowId() As Integer Implements IRequestPackage.GetStartingWorkflowId
-            Return Nothing
+            Return Repository.Packages.GetStartingWorkflowId(Me)
         End Function
         Public Property Comments() As String Implements Domain.IRequestPackage.Comments
             Get

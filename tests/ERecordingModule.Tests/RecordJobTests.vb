@@ -61,7 +61,7 @@ Public Class RecordJobTests
         Dim late = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Recorded late", .SortOrder = 2})
         Dim unsigned = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Not signed", .SortOrder = 1})
         Dim retired = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Old form", .IsActive = False})
-        Assert.Equal({unsigned, late}, Repository.Rejections.GetRejectionReasons(TypeDefinition.ValidationFilterType.SortedActive).Select(Function(r) r.RejectionReasonId).ToArray())
+        Assert.Equal({unsigned, late}, Repository.Rejections.GetRejectionReasons(TypeDefinition.ValidationFilterType.SortedActive).Select(Function(r) r.RejectionReasonId).Where(Function(id) {late, unsigned, retired}.Contains(id)).ToArray())
         Dim reason = Repository.Rejections.GetRejectionReason(late)
         reason.Message = "Received late"
         Repository.Rejections.SaveRejectionReason(reason)

@@ -27,7 +27,7 @@ Namespace DataAccess.Entity
 
             Next
             If request.Status.Description = TypeDefinition.StatusType.Received AndAlso Not (request.CurrentQueueId.HasValue) Then
-
+                request.CurrentQueueId = request.GetStartingWorkflowId()
             End If
 
 
