@@ -172,7 +172,7 @@ Public Module Program
         Repository.Workflows.InitializeQueueManagerForPackage(unpaid)
         Console.WriteLine("20 Run the workflow: PKG-4003 " & controller.Process(unpaid).ToString() & ": " & controller.Messages.Last() & "; status stays " & unpaid.Status.Description.ToString())
         unpaid.QueueManager.MoveToNextQueue()
-        Console.WriteLine("19 Queues: PKG-4003 moved on to " & unpaid.QueueManager.CurrentQueue.Name & " (queue " & unpaid.CurrentQueueId & ")")
+        Console.WriteLine("19 Queues: PKG-4003 moved on to " & unpaid.QueueManager.CurrentQueue.Name & " (queue " & CType(unpaid, IRequestPackage).CurrentQueueId & ")")
     End Sub
 
     ''' <summary>
