@@ -6,6 +6,11 @@ Imports System.Data.Common
 ''' </summary>
 Public Module Program
 
+    ''' <summary>
+    ''' The file store (option resource_path) of this run.
+    ''' </summary>
+    Private ReadOnly ResourceRoot As String = IO.Path.Combine(IO.Path.GetTempPath(), "erecording-example")
+
     Public Sub Main()
         SqlServer.SqlServerStandIn.Install()
         Repository.CreateConnectionString("county-sql", "eRecording")
@@ -173,6 +178,57 @@ Public Module Program
         Console.WriteLine("20 Run the workflow: PKG-4003 " & controller.Process(unpaid).ToString() & ": " & controller.Messages.Last() & "; status stays " & unpaid.Status.Description.ToString())
         unpaid.QueueManager.MoveToNextQueue()
         Console.WriteLine("19 Queues: PKG-4003 moved on to " & unpaid.QueueManager.CurrentQueue.Name & " (queue " & CType(unpaid, IRequestPackage).CurrentQueueId & ")")
+
+        Dim recordedPackage = NewSubmission("PKG-5001", vendorId, "TC01", Date.Now)
+        recordedPackage.Package = New Package With {.Documents = New List(Of IERecordDocument)}
+        Repository.Packages.SaveNewlySubmittedPackage(recordedPackage)
+        Dim recordingFee = Execute("INSERT INTO FeeItems (Name) VALUES (@Name) SELECT SCOPE_IDENTITY()", "@Name", "Recording Fee")
+        For sequence = 1 To 2
+            Dim documentId = RecordDocument("2026-00" & sequence, sequence + 1)
+            If sequence = 1 Then
+                For Each amount In {-25D, -4.5D}
+                    Execute("INSERT INTO Transactions (DocumentID, FeeItemID, Amount, PaymentType, Void) VALUES (@DocumentID, @FeeItemID, @Amount, @PaymentType, @Void) SELECT SCOPE_IDENTITY()",
+                            "@DocumentID", documentId, "@FeeItemID", recordingFee, "@Amount", amount, "@PaymentType", "charge", "@Void", False)
+                Next
+            End If
+            Dim document As New ERecordDocument With {.Id = documentId, .Sequence = sequence, .InstrumentCode = "WD"}
+            document.EmbeddedFile.DocumentImages.Add(New EmbeddedDocument With {.ePackageId = recordedPackage.ePackageId, .DocumentSequence = sequence, .DocumentType = ERecordingModule.TypeDefinition.EmbeddedDocumentType.Primary})
+            recordedPackage.Package.Documents.Add(document)
+        Next
+        Repository.Documents.CreatePackageDocumentRelationship(recordedPackage)
+        Dim recordedDocuments = Repository.Documents.GetPackageDocuments(recordedPackage.ePackageId).ToList()
+        Console.WriteLine("21 Original documents: " & String.Join("; ", recordedDocuments.Select(Function(d) d.Number & " book " & d.Instrument.Book & " page " & d.Instrument.Page & ", " & d.Images.Count() & " page images, fees " & d.TotalAmount().ToString("0.00"))) &
+                          "; department " & Repository.Documents.GetDepartment(Nothing))
+
+        Repository.Endorsements.CreateEndorsementsForPackage(recordedPackage, recordedDocuments)
+        Console.WriteLine("22 Endorsements: " & String.Join("; ", recordedPackage.Package.Documents.Select(Function(d) d.RecordingEndorsement).Select(Function(e) e.InstrumentNumber & " Book " & e.Volume & " Page " & e.VolumePage & ", " & e.Pages & " pages, receipt " & e.ReceiptNumber & ", recorded " & e.DateTimeRecordedText & ", total " & e.TotalAmount.ToString("0.00"))))
+
+        Repository.Images.SaveImage(New EmbeddedDocument With {.ePackageId = packageId, .DocumentSequence = 1, .DocumentType = ERecordingModule.TypeDefinition.EmbeddedDocumentType.Primary, .EncodedFile = Convert.ToBase64String(Text.Encoding.ASCII.GetBytes("scanned page"))})
+        Dim storedImage = Repository.Images.RetrievePackageImages(packageId).Single()
+        Console.WriteLine("23 Images: package " & packageId & " image " & storedImage.Id & " of document " & storedImage.DocumentSequence & " decodes to '" & Text.Encoding.ASCII.GetString(storedImage.Image) & "'")
+        Repository.Images.RemovePackageImages("PKG-1001")
+        Console.WriteLine("23 Images: after removal: " & Repository.Images.RetrievePackageImages(packageId).Count())
+
+        Dim merger As New ERecordingModule.Domain.BrateNo.DocumentRecordingMerger
+        merger.Merge(recordedPackage)
+        For Each document In recordedPackage.Package.Documents
+            Dim tiffPath = IO.Path.Combine(ResourceRoot, "merged-" & document.Sequence & ".tif")
+            IO.File.WriteAllBytes(tiffPath, Convert.FromBase64String(document.EmbeddedFile.PrimaryImage.EncodedFile))
+            Using tiff = Drawing.Image.FromFile(tiffPath)
+                Console.WriteLine("24 Merge: document " & document.Sequence & " is a TIFF of " & tiff.GetFrameCount(Drawing.Imaging.FrameDimension.Page) & " pages: " & tiffPath)
+            End Using
+        Next
+
+        Dim receiptNumberId = Execute("INSERT INTO Receipts (ReceiptNumber, Void) VALUES (@ReceiptNumber, @Void) SELECT SCOPE_IDENTITY()", "@ReceiptNumber", "R-5001", "@Void", False)
+        recordedPackage.Package.Receipt = receiptNumberId
+        Repository.Receipts.RecordPackageId(recordedPackage)
+        Console.WriteLine("25 Receipts: PKG-5001 has receipt " & CType(Repository.Receipts.GetPackageReceipt(recordedPackage.ePackageId), Receipt).ReceiptNumber)
+
+        Execute("INSERT INTO FeeStructures (InstrumentID, Amount, PublicTrustTax) VALUES (@InstrumentID, @Amount, @PublicTrustTax) SELECT SCOPE_IDENTITY()", "@InstrumentID", 1, "@Amount", 12.5D, "@PublicTrustTax", True)
+        Execute("INSERT INTO FeeInputs (Code, PRIAName) VALUES (@Code, @PRIAName) SELECT SCOPE_IDENTITY()", "@Code", "PGS", "@PRIAName", "PageCount")
+        Console.WriteLine("26 Fees and taxes: document 2026-001 fees " & String.Join(", ", Repository.Transactions.GetAllTransactions(recordedDocuments(0).Id).Select(Function(f) f.Name & " " & f.Amount.ToString("0.00"))) &
+                          "; public trust tax WD " & recordedPackage.Package.Documents(0).PublicTrustTaxAmount.ToString("0.00") & ", REL " & New ERecordDocument With {.InstrumentCode = "REL"}.PublicTrustTaxAmount.ToString("0.00") &
+                          "; fee input PageCount has code " & New DocumentFeeInput With {.Name = "PageCount"}.FeeCode)
     End Sub
 
     ''' <summary>
@@ -182,6 +238,28 @@ Public Module Program
         Return New ERequestPackage(received) With {.PackageNumber = number, .OriginalXmlRequest = "<PRIA_REQUEST><PACKAGE><NUMBER>" & number & "</NUMBER></PACKAGE></PRIA_REQUEST>",
             .SubmittingParty = New SubmittingParty With {.Id = vendorId, .Code = vendorCode}, .RequestingParty = New RequestingParty With {.UnparsedName = "Ann Filer"},
             .ReceivingParty = New ReceivingParty, .Package = New Package, .Status = New Status With {.Description = ERecordingModule.TypeDefinition.StatusType.Received}}
+    End Function
+
+    ''' <summary>
+    ''' A document as the county's recording system records it: its instrument and a page image
+    ''' file for each page under resource_path; returns its id.
+    ''' </summary>
+    Private Function RecordDocument(ByVal number As String, ByVal pages As Integer) As Integer
+        Dim documentId = Execute("INSERT INTO Documents (Number, InstrumentID, CreatedByName, Pages, ReceiptNumber, ReceiptID, RecordedDate) VALUES (@Number, @InstrumentID, @CreatedByName, @Pages, @ReceiptNumber, @ReceiptID, @RecordedDate) SELECT SCOPE_IDENTITY()",
+                                 "@Number", number, "@InstrumentID", 1, "@CreatedByName", "Pat Clerk", "@Pages", pages, "@ReceiptNumber", "R-5001", "@ReceiptID", 1, "@RecordedDate", Date.Now)
+        Execute("INSERT INTO DocInstruments (DocumentID, Book, Page, VolCert) VALUES (@DocumentID, @Book, @Page, @VolCert) SELECT SCOPE_IDENTITY()", "@DocumentID", documentId, "@Book", "812", "@Page", CStr(40 + documentId), "@VolCert", "")
+        IO.Directory.CreateDirectory(IO.Path.Combine(ResourceRoot, "pages"))
+        For page = 1 To pages
+            Dim fileName = number & "-" & page & ".png"
+            Using bitmap As New Drawing.Bitmap(320, 200), graphics = Drawing.Graphics.FromImage(bitmap)
+                graphics.Clear(Drawing.Color.White)
+                graphics.DrawString("Document " & number & ", page " & page & " of " & pages, Drawing.SystemFonts.DefaultFont, Drawing.Brushes.Black, 10, 10)
+                graphics.DrawRectangle(Drawing.Pens.Black, 5, 5, 309, 189)
+                bitmap.Save(IO.Path.Combine(ResourceRoot, "pages", fileName), Drawing.Imaging.ImageFormat.Png)
+            End Using
+            Execute("INSERT INTO Images (DocumentID, RelativePath, FileName, PageNumber) VALUES (@DocumentID, @RelativePath, @FileName, @PageNumber) SELECT SCOPE_IDENTITY()", "@DocumentID", documentId, "@RelativePath", "pages", "@FileName", fileName, "@PageNumber", page)
+        Next
+        Return documentId
     End Function
 
     ''' <summary>
@@ -195,7 +273,7 @@ Public Module Program
         Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (@UserID, @UserName, @FullName, @CashDrawerID)", "@UserID", 2, "@UserName", "jdoe", "@FullName", "Jo Doe", "@CashDrawerID", 8)
         Execute("INSERT INTO Instruments (Code, Name, Active, eRecord, HasLabelsDefined, WorkflowSchemaID) VALUES (@Code, @Name, @Active, @eRecord, @HasLabelsDefined, @WorkflowSchemaID)",
                 "@Code", "WD", "@Name", "Warranty Deed", "@Active", True, "@eRecord", True, "@HasLabelsDefined", True, "@WorkflowSchemaID", 1)
-        For Each [option] In {({Keys.eRecordingCashDrawer, "7"}), ({Keys.eRecordingDepartment, "1"}), ({Keys.BrateNoResourcePath, IO.Path.Combine(IO.Path.GetTempPath(), "erecording-example")}), ({Keys.eRecordingAllowResetPackage, "yes"})}
+        For Each [option] In {({Keys.eRecordingCashDrawer, "7"}), ({Keys.eRecordingDepartment, "1"}), ({Keys.BrateNoResourcePath, ResourceRoot}), ({Keys.eRecordingAllowResetPackage, "yes"})}
             Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", [option](0), "@OptionValue", [option](1))
         Next
     End Sub

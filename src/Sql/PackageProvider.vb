@@ -69,6 +69,10 @@ Public Class PackageProvider
         Delete("DELETE FROM ePackage WHERE ePackageID = @ePackageID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", DbType.Int32, ePackageId)})
     End Sub
 
+    Friend Sub RecordReceiptPackage(ByVal receiptId As Integer, ByVal ePackageId As Integer)
+        Update("UPDATE Receipts SET ePackageID = @ePackageID WHERE ReceiptID = @ReceiptID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", DbType.Int32, ePackageId), New Parameter("@ReceiptID", DbType.Int32, receiptId)})
+    End Sub
+
     Friend Sub VoidReceipt(ByVal receiptId As Integer)
         Update("UPDATE Receipts SET Void = @Void WHERE ReceiptID = @ReceiptID", New List(Of IDbDataParameter) From {New Parameter("@Void", DbType.Boolean, True), New Parameter("@ReceiptID", DbType.Int32, receiptId)})
     End Sub

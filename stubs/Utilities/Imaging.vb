@@ -1,7 +1,9 @@
-' Stand-in for the maker's Utilities library: TIFF work with System.Drawing.
+' Stand-in for the maker's Utilities library: TIFF work; System.Drawing reads the page images,
+' the NuGet package BitMiracle.LibTiff.NET writes the multi-page TIFF.
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.IO
+Imports BitMiracle.LibTiff.Classic
 
 Namespace Imaging
 
@@ -36,7 +38,7 @@ Namespace Imaging
     End Class
 
     ''' <summary>
-    ''' Writes every frame of the given images, in order, as one multi-page TIFF.
+    ''' Writes every frame of the given images, in order, as one multi-page TIFF (RGB, LZW).
     ''' </summary>
     Public MustInherit Class ATiffConverter
         Implements ITiffConverter
@@ -45,37 +47,52 @@ Namespace Imaging
         Protected MustOverride Function Sources() As IEnumerable(Of Byte())
 
         Public Function Convert() As Byte() Implements ITiffConverter.Convert
-            Dim codec = ImageCodecInfo.GetImageEncoders().First(Function(c) c.MimeType = "image/tiff")
-            Dim pages As New List(Of Image)
-            Try
-                For Each source In Sources()
-                    Using img = Image.FromStream(New MemoryStream(source))
-                        For frame = 0 To img.GetFrameCount(FrameDimension.Page) - 1
-                            img.SelectActiveFrame(FrameDimension.Page, frame)
-                            pages.Add(New Bitmap(img))
-                        Next
-                    End Using
-                Next
-                Using output As New MemoryStream
-                    pages(0).Save(output, codec, Parameters(EncoderValue.MultiFrame))
-                    For Each page In pages.Skip(1)
-                        pages(0).SaveAdd(page, Parameters(EncoderValue.FrameDimensionPage))
+            Using output As New MemoryStream
+                Using writer As Tiff = Tiff.ClientOpen("merged", "w", output, New TiffStream)
+                    For Each source In Sources()
+                        Using img = Image.FromStream(New MemoryStream(source))
+                            For frame = 0 To img.GetFrameCount(FrameDimension.Page) - 1
+                                img.SelectActiveFrame(FrameDimension.Page, frame)
+                                Using page As New Bitmap(img)
+                                    WritePage(writer, page)
+                                End Using
+                            Next
+                        End Using
                     Next
-                    pages(0).SaveAdd(Parameters(EncoderValue.Flush))
-                    Return output.ToArray()
                 End Using
-            Finally
-                For Each page In pages
-                    page.Dispose()
-                Next
-            End Try
+                Return output.ToArray()
+            End Using
         End Function
 
-        Private Shared Function Parameters(ByVal value As EncoderValue) As EncoderParameters
-            Dim result As New EncoderParameters(1)
-            result.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(value))
-            Return result
-        End Function
+        ''' <summary>
+        ''' One directory (page) of 8-bit RGB rows.
+        ''' </summary>
+        Private Shared Sub WritePage(ByVal tiff As Tiff, ByVal page As Bitmap)
+            tiff.SetField(TiffTag.IMAGEWIDTH, page.Width)
+            tiff.SetField(TiffTag.IMAGELENGTH, page.Height)
+            tiff.SetField(TiffTag.SAMPLESPERPIXEL, 3)
+            tiff.SetField(TiffTag.BITSPERSAMPLE, 8)
+            tiff.SetField(TiffTag.PHOTOMETRIC, Photometric.RGB)
+            tiff.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG)
+            tiff.SetField(TiffTag.COMPRESSION, Compression.LZW)
+            tiff.SetField(TiffTag.ROWSPERSTRIP, page.Height)
+            tiff.SetField(TiffTag.SUBFILETYPE, FileType.PAGE)
+            Dim data = page.LockBits(New Rectangle(0, 0, page.Width, page.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb)
+            Try
+                Dim stored(data.Stride - 1) As Byte, row(page.Width * 3 - 1) As Byte
+                For y = 0 To page.Height - 1
+                    Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, stored, 0, data.Stride)
+                    For x = 0 To page.Width - 1
+                        ' Stored as blue, green, red; written as red, green, blue.
+                        row(x * 3) = stored(x * 3 + 2) : row(x * 3 + 1) = stored(x * 3 + 1) : row(x * 3 + 2) = stored(x * 3)
+                    Next
+                    tiff.WriteScanline(row, y)
+                Next
+            Finally
+                page.UnlockBits(data)
+            End Try
+            tiff.WriteDirectory()
+        End Sub
     End Class
 
     Public Class MultiPageTiffConverter
