@@ -95,17 +95,6 @@ Public Module Program
         Repository.Checkouts.CheckIn(package)
         Console.WriteLine("10 Checkout: after check-in, free: " & Repository.Checkouts.CanAccess(package))
 
-        Console.WriteLine("16 Instruments: " & String.Join(", ", Repository.Instruments.GetInstrumentTypes().Select(Function(i) i.Code & " " & i.Name)) &
-                          "; labels defined for WD: " & Repository.Instruments.FindInstrumentLabelsDefined(Repository.Instruments.FindInstrumentTypeByCode("WD").Id))
-
-        Console.WriteLine("17 Options: cash drawer " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingCashDrawer) &
-                          ", resource path " & Repository.Options.GetValueFromOptions("resource_path"))
-        Repository.Options.ChangeOptionsValue("no", Keys.eRecordingAllowResetPackage)
-        Console.WriteLine("17 Options: allow reset changed to " & Repository.Options.GetValueFromOptions(Keys.eRecordingAllowResetPackage))
-        Repository.Options.DeleteOptionRow(Keys.eRecordingAllowResetPackage)
-        Console.WriteLine("17 Options: after delete, as a number with its default: " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingAllowResetPackage))
-        Console.WriteLine("13 Stored XML: " & Repository.PackageXML.GetXmlForPackage(package))
-
         Repository.History.CreateHistoricalRecord(package, ERecordingModule.TypeDefinition.StatusType.Received)
         Repository.History.CreateHistoricalRecord(New HistoricalRecord With {.ePackageId = packageId, .StatusId = 2, .UserId = 2, .Details = "checked by Jo"})
         Console.WriteLine("11 History: " & String.Join("; ", Repository.History.GetHistoricalRecord(package).Select(Function(r) r.Title & " by user " & r.UserId)))
@@ -118,6 +107,7 @@ Public Module Program
         Console.WriteLine("12 XML archive: moved to " & rejectedArchive.AbsolutePath & ", accepted copy left: " & IO.File.Exists(archive.AbsolutePath))
         rejectedArchive.Delete()
         Console.WriteLine("12 XML archive: after delete, exists: " & IO.File.Exists(rejectedArchive.AbsolutePath))
+        Console.WriteLine("13 Stored XML: " & Repository.PackageXML.GetXmlForPackage(package))
 
         Dim unsigned = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Not signed", .SortOrder = 1})
         Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Old form", .IsActive = False})
@@ -130,6 +120,15 @@ Public Module Program
                           "; login with the new password: " & Repository.Vendors.AreVendorCredentialsValid("titleco", "s3cret") &
                           ", with a wrong one: " & Repository.Vendors.AreVendorCredentialsValid("titleco", "guess"))
 
+        Console.WriteLine("16 Instruments: " & String.Join(", ", Repository.Instruments.GetInstrumentTypes().Select(Function(i) i.Code & " " & i.Name)) &
+                          "; labels defined for WD: " & Repository.Instruments.FindInstrumentLabelsDefined(Repository.Instruments.FindInstrumentTypeByCode("WD").Id))
+
+        Console.WriteLine("17 Options: cash drawer " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingCashDrawer) &
+                          ", resource path " & Repository.Options.GetValueFromOptions("resource_path"))
+        Repository.Options.ChangeOptionsValue("no", Keys.eRecordingAllowResetPackage)
+        Console.WriteLine("17 Options: allow reset changed to " & Repository.Options.GetValueFromOptions(Keys.eRecordingAllowResetPackage))
+        Repository.Options.DeleteOptionRow(Keys.eRecordingAllowResetPackage)
+        Console.WriteLine("17 Options: after delete, as a number with its default: " & Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingAllowResetPackage))
         Console.WriteLine("17 Options: enabled workflow steps " & String.Join(", ", Repository.Options.GetWorkflowEnabledSteps().Select(Function(s) s.StepOrder & " " & s.ClassInstanceName)))
 
         Dim recordedQueueId = Execute("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES (@TaskName, @ReportSort, @Group, @Type) SELECT SCOPE_IDENTITY()", "@TaskName", "Recorded", "@ReportSort", 99, "@Group", 9, "@Type", 2)
@@ -149,6 +148,13 @@ Public Module Program
         Console.WriteLine("19 Queues: PKG-4001 starts in " & deed.QueueManager.CurrentQueue.Name & " with " & String.Join(", ", deed.QueueManager.CurrentItemsAvailable.Single().ActionItems.Select(Function(a) a.Title)) &
                           "; Pat may work it: " & Repository.Workflows.IsUserAuthorizedForQueue(queueId, 1) & ", Jo: " & Repository.Workflows.IsUserAuthorizedForQueue(queueId, 2) &
                           "; Pat's queues: " & String.Join(", ", Repository.Workflows.GetUsersQueues(Manager.BrateNoUser).Select(Function(q) q.Name)) & ", default " & Repository.Workflows.UsersDefaultQueue(Manager.BrateNoUser).Name)
+
+        Dim moving = NewSubmission("PKG-3901", vendorId, "TC01", Date.Now)
+        moving.Package = New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.InstrumentCode = "WD"}}}
+        Repository.Packages.SaveNewlySubmittedPackage(moving)
+        Repository.Workflows.InitializeQueueManagerForPackage(moving)
+        moving.QueueManager.MoveToNextQueue()
+        Console.WriteLine("19 Queues: PKG-3901 moved on to " & moving.QueueManager.CurrentQueue.Name & " (queue " & CType(moving, IRequestPackage).CurrentQueueId & ")")
 
         For Each [step] In {"RejectPackage", "CreateReceipt", "ChangeStatus", "ArchiveXML", "CloseTab"}.Select(Function(name, i) (name, i + 1))
             Dim stepId = Execute("INSERT INTO WorkflowSteps (Name, ClassInstanceName, IsUserDefined) VALUES (@Name, @ClassInstanceName, @IsUserDefined) SELECT SCOPE_IDENTITY()", "@Name", [step].name, "@ClassInstanceName", "ERecordingModule.Workflow." & [step].name, "@IsUserDefined", False)
@@ -176,8 +182,6 @@ Public Module Program
         Repository.Packages.SaveNewlySubmittedPackage(unpaid)
         Repository.Workflows.InitializeQueueManagerForPackage(unpaid)
         Console.WriteLine("20 Run the workflow: PKG-4003 " & controller.Process(unpaid).ToString() & ": " & controller.Messages.Last() & "; status stays " & unpaid.Status.Description.ToString())
-        unpaid.QueueManager.MoveToNextQueue()
-        Console.WriteLine("19 Queues: PKG-4003 moved on to " & unpaid.QueueManager.CurrentQueue.Name & " (queue " & CType(unpaid, IRequestPackage).CurrentQueueId & ")")
 
         Dim recordedPackage = NewSubmission("PKG-5001", vendorId, "TC01", Date.Now)
         recordedPackage.Package = New Package With {.Documents = New List(Of IERecordDocument)}
@@ -229,6 +233,27 @@ Public Module Program
         Console.WriteLine("26 Fees and taxes: document 2026-001 fees " & String.Join(", ", Repository.Transactions.GetAllTransactions(recordedDocuments(0).Id).Select(Function(f) f.Name & " " & f.Amount.ToString("0.00"))) &
                           "; public trust tax WD " & recordedPackage.Package.Documents(0).PublicTrustTaxAmount.ToString("0.00") & ", REL " & New ERecordDocument With {.InstrumentCode = "REL"}.PublicTrustTaxAmount.ToString("0.00") &
                           "; fee input PageCount has code " & New DocumentFeeInput With {.Name = "PageCount"}.FeeCode)
+
+        Dim review As New ERequestPackage(Date.Now) With {.PackageNumber = "PKG-6001", .Package = New Package With {.Documents = New List(Of IERecordDocument) From {
+            New ERecordDocument With {.Sequence = 1, .IsApproved = True},
+            New ERecordDocument With {.Sequence = 2, .ActionItems = New List(Of IActionItem) From {New Domain.ActionItem With {.Title = "Fees are correct", .IsValidated = True}, New Domain.ActionItem With {.Title = "Labels are placed"}}}}}}
+        Console.WriteLine("27 Validation: PKG-6001 valid " & review.IsValid & ": " & String.Join(" | ", review.ValidityErrors))
+        Dim approvedReview As New ERequestPackage(Date.Now) With {.PackageNumber = "PKG-6002", .Package = New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.Sequence = 1, .IsApproved = True}}}}
+        Console.WriteLine("27 Validation: PKG-6002 with every document approved valid " & approvedReview.IsValid)
+
+        Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.Formatting.eRecordingNameFormat, "@OptionValue", "[last], [first] [middle]")
+        Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.Formatting.eRecordingNameCasing, "@OptionValue", "yes")
+        Console.WriteLine("28 Party names: " & New DocumentParty With {.FirstName = "Ann", .MiddleName = "B", .LastName = "Smith"}.FullName & "; " & New DocumentParty With {.UnparsedName = "Acme Title LLC"}.FullName &
+                          "; " & New RequestingParty With {.ContactName = "Ann Filer", .ContactType = "Phone", .ContactValue = "555-0100"}.ContactDisplay & "; vendor [" & New SubmittingParty With {.UnparsedName = "Title Co"}.PaddedVendor & "]")
+
+        Dim requestXml = "<PRIA_REQUEST><PACKAGE><REQUESTING_PARTY _City=""Dover"" _State=""DE"" _PostalCode=""19901"" /></PACKAGE></PRIA_REQUEST>"
+        Dim root = requestXml.ToXmlElements().Single()
+        Dim location = root.Descendants("REQUESTING_PARTY").Single().ConvertToLocation()
+        deed.Package.Number = deed.PackageNumber
+        Dim response As New EResponsePackage With {.OriginalRequest = deed, .Package = deed.Package, .ePackageId = deed.ePackageId, .ResponseType = ERecordingModule.TypeDefinition.ResponseType.Status,
+                                                   .Status = deed.Status.Description, .ResponseXml = root}
+        Console.WriteLine("29 Response package: " & response.ResponseType.ToString() & " for " & response.PackageNumber & " (" & response.Status.ToString() & ") at " & response.DateTimeOfText &
+                          "; requesting party in " & location.City & ", " & location.State & " " & location.ZipCode & "; hash of 'password' " & "password".Hash())
     End Sub
 
     ''' <summary>

@@ -126,7 +126,8 @@ Public MustInherit Class AEntityBase
                 If isPropertyAGenericList(prop) Then 'check if implements list interface
 
                     Dim listObj As Object = prop.GetValue(Me, Nothing)
-                    validateListTypes(prop, listObj)
+                    ' An invalid item makes the entity invalid, as an invalid child entity does.
+                    If Not validateListTypes(prop, listObj) Then nullableOutput = False
 
                 ElseIf interfaceType IsNot Nothing Then 'is an entity base class
                     Dim instantiatedObject As Object = prop.GetValue(Me, Nothing)
@@ -218,6 +219,8 @@ Public MustInherit Class AEntityBase
         Dim PropertyListGenericType As Type = prop.PropertyType
 
         Dim listIsValid As Boolean = True
+        ' A list that was never filled (Nothing) holds no invalid item.
+        If list Is Nothing Then Return listIsValid
         For Each obj In list
 
             ' Items that do not derive from AEntityBase are skipped.
@@ -226,7 +229,7 @@ Public MustInherit Class AEntityBase
 
             If isAssignableFromEntityBase Then
                 Dim objectAsEntityBase As AEntityBase = CType(obj, AEntityBase)
-                listIsValid = checkValidityAndAddErrors(objectAsEntityBase)
+                listIsValid = checkValidityAndAddErrors(objectAsEntityBase) And listIsValid
             End If
 
         Next

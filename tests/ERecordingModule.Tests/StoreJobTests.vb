@@ -25,7 +25,7 @@ Public Class StoreJobTests
     Public Sub RegistryCreatesEachProviderOnceFromItsSetting()
         Assert.IsType(Of DataAccess.Entity.StatusProvider)(Repository.Status)
         Assert.Same(Repository.Options, Repository.Options)
-        Assert.Equal(0D, Repository.Taxes.GetPublicTaxAmount("WD"))
+        Assert.IsType(Of DataAccess.Entity.TaxProvider)(Repository.Taxes)
     End Sub
 
     <Fact>
