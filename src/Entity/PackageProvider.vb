@@ -86,7 +86,9 @@ Namespace DataAccess.Entity
         End Function
 
         Public Overrides Function RetrievePendingPackageCount() As Integer
-            Return GetAll(ProcessType.NoXML).Count
+            Using db = Repository.GetContext()
+                Return withoutOthersCheckouts(New PackageQueryByStatusOfNotAccepted(New PackageQueryWithoutXml).Query(db), db).Count()
+            End Using
         End Function
 
         ''' <summary>
@@ -95,8 +97,11 @@ Namespace DataAccess.Entity
         ''' </summary>
         Public Overrides Function RetrievePendingPackageCount(userID As Integer, Optional request As IRequestPackage = Nothing) As Integer
             Dim queues = Repository.Workflows.GetUsersQueues(New BrateNoUser(String.Empty, userID, String.Empty, String.Empty, 0, 0)).Select(Function(queue) queue.Id).ToList
-            Return GetAll(ProcessType.NoXML).Where(Function(package) package.CurrentQueueId.HasValue AndAlso queues.Contains(package.CurrentQueueId.Value) AndAlso
-                                                                  (request Is Nothing OrElse package.ePackageId <> request.ePackageId)).Count
+            Dim leftOut = If(request Is Nothing, 0, request.ePackageId)
+            Using db = Repository.GetContext()
+                Return withoutOthersCheckouts(New PackageQueryByStatusOfNotAccepted(New PackageQueryWithoutXml).Query(db), db).
+                    Count(Function(row) row.Package.WorkflowTaskID.HasValue AndAlso queues.Contains(row.Package.WorkflowTaskID.Value) AndAlso row.Package.ePackageID <> leftOut)
+            End Using
         End Function
 
         Public Overrides Function UserHasUncheckedPackages(userId As Integer) As Boolean
@@ -128,9 +133,9 @@ Namespace DataAccess.Entity
             Repository.Rejections.RemoveRejectionsForPackage(package)
             Repository.Images.RemovePackageImages(package.PackageNumber, True)
             Dim startingQueue = GetStartingWorkflowId(package)
-            Call New DataAccess.Sql.PackageProvider().ChangeStatusAndQueue(package.ePackageId, StatusType.Received, If(startingQueue > 0, CType(startingQueue, Integer?), Nothing))
-            package.Status = New Status With {.Description = StatusType.Received}
             package.CurrentQueueId = If(startingQueue > 0, CType(startingQueue, Integer?), Nothing)
+            Call New DataAccess.Sql.PackageProvider().ChangeStatusAndQueue(package.ePackageId, StatusType.Received, package.CurrentQueueId)
+            package.Status = New Status With {.Description = StatusType.Received}
             Return StatusType.Received
         End Function
 
@@ -185,23 +190,29 @@ Namespace DataAccess.Entity
         End Function
 
         ''' <summary>
+        ''' The rows whose package no other user holds checked out (an unexpired checkout).
+        ''' </summary>
+        Private Function withoutOthersCheckouts(rows As IQueryable(Of PackageQueryRepository), db As brateno_eRecordingEntities) As IQueryable(Of PackageQueryRepository)
+            Dim now = Date.Now, userId = Manager.BrateNoUser.UserID
+            Return rows.Where(Function(row) Not db.Checkouts.Any(Function(state) state.ItemID = row.Package.ePackageID And state.ItemType = EventItemTypes.eRecording And
+                                                                               state.Expiration > now And state.UserId <> userId))
+        End Function
+
+        ''' <summary>
         ''' Runs the query, leaving out packages that another user holds checked out unless asked not
-        ''' to, in queue order, and builds the packages, with their stored XML when asked.
+        ''' to, in queue order, and builds the packages, with their stored XML (read in one query) when asked.
         ''' </summary>
         Private Function getRequests(query As QueryComponent(Of PackageQueryRepository), withXml As Boolean, Optional notCheckedOut As Boolean = True) As List(Of IRequestPackage)
             Dim results As New List(Of IRequestPackage)
             Using db = Repository.GetContext()
                 Dim rows = query.Query(db)
                 If rows Is Nothing Then Return results
-                Dim now = Date.Now, userId = Manager.BrateNoUser.UserID
-                If notCheckedOut Then
-                    rows = rows.Where(Function(row) Not db.Checkouts.Any(Function(state) state.ItemID = row.Package.ePackageID And state.ItemType = EventItemTypes.eRecording And
-                                                                                       state.Expiration > now And state.UserId <> userId))
-                End If
-                For Each row In rows.OrderBy(Function(item) item.QueueDateTime).ThenBy(Function(item) item.Package.ePackageID).ToList
-                    Dim packageId = row.Package.ePackageID
-                    Dim xml = If(withXml, db.ePackageXML.Where(Function(stored) stored.ePackageID = packageId).FirstOrDefault, Nothing)
-                    results.Add(populateRequest(row.Package, xml, row.Status, row.Rejections, row.Vendor))
+                If notCheckedOut Then rows = withoutOthersCheckouts(rows, db)
+                Dim found = rows.OrderBy(Function(item) item.QueueDateTime).ThenBy(Function(item) item.Package.ePackageID).ToList
+                Dim packageIds = found.Select(Function(row) row.Package.ePackageID).ToList
+                Dim xmls = If(withXml, db.ePackageXML.Where(Function(stored) packageIds.Contains(stored.ePackageID)).ToList, New List(Of ePackageXML))
+                For Each row In found
+                    results.Add(populateRequest(row.Package, xmls.FirstOrDefault(Function(stored) stored.ePackageID = row.Package.ePackageID), row.Status, row.Rejections, row.Vendor))
                 Next
             End Using
             Return results
