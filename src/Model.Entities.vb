@@ -18,19 +18,6 @@ Imports System.Runtime.Serialization
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackage
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackage object.
-    '''</summary>
-    Public Shared Function CreateePackage(ByVal ePackageID As Integer, ByVal eVendorID As Integer, ByVal statusID As Integer) As ePackage
-        Dim ePackageEntity As New ePackage()
-        ePackageEntity.ePackageID = ePackageID
-        ePackageEntity.eVendorID = eVendorID
-        ePackageEntity.StatusID = statusID
-        Return ePackageEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -185,21 +172,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageHistory
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageHistory object.
-    '''</summary>
-    Public Shared Function CreateePackageHistory(ByVal iD As Integer, ByVal ePackageID As Integer, ByVal statusID As Integer, ByVal dateTimeValue As Date, ByVal userID As Integer) As ePackageHistory
-        Dim ePackageHistoryEntity As New ePackageHistory()
-        ePackageHistoryEntity.ID = iD
-        ePackageHistoryEntity.ePackageID = ePackageID
-        ePackageHistoryEntity.StatusID = statusID
-        ePackageHistoryEntity.DateTime = dateTimeValue
-        ePackageHistoryEntity.UserID = userID
-        Return ePackageHistoryEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -326,19 +298,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageRejections
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageRejections object.
-    '''</summary>
-    Public Shared Function CreateePackageRejections(ByVal iD As Integer, ByVal ePackageID As Integer, ByVal eRejectionReasonID As Integer) As ePackageRejections
-        Dim ePackageRejectionsEntity As New ePackageRejections()
-        ePackageRejectionsEntity.ID = iD
-        ePackageRejectionsEntity.ePackageID = ePackageID
-        ePackageRejectionsEntity.eRejectionReasonID = eRejectionReasonID
-        Return ePackageRejectionsEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -423,17 +382,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageStatus
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageStatus object.
-    '''</summary>
-    Public Shared Function CreateePackageStatus(ByVal statusID As Integer) As ePackageStatus
-        Dim ePackageStatusEntity As New ePackageStatus()
-        ePackageStatusEntity.StatusID = statusID
-        Return ePackageStatusEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -476,18 +424,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageXML
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageXML object.
-    '''</summary>
-    Public Shared Function CreateePackageXML(ByVal iD As Integer, ByVal ePackageID As Integer) As ePackageXML
-        Dim ePackageXMLEntity As New ePackageXML()
-        ePackageXMLEntity.ID = iD
-        ePackageXMLEntity.ePackageID = ePackageID
-        Return ePackageXMLEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -544,18 +480,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Instruments
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Instruments object.
-    '''</summary>
-    Public Shared Function CreateInstruments(ByVal instrumentID As Integer, ByVal hasLabelsDefined As Boolean) As Instruments
-        Dim instruments As New Instruments()
-        instruments.InstrumentID = instrumentID
-        instruments.HasLabelsDefined = hasLabelsDefined
-        Return instruments
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -668,18 +592,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class eVendors
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new eVendors object.
-    '''</summary>
-    Public Shared Function CreateeVendors(ByVal eVendorID As Integer, ByVal customerID As Integer) As eVendors
-        Dim eVendorsEntity As New eVendors()
-        eVendorsEntity.eVendorID = eVendorID
-        eVendorsEntity.CustomerID = customerID
-        Return eVendorsEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -792,22 +704,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Checkout
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Checkout object.
-    '''</summary>
-    Public Shared Function CreateCheckout(ByVal checkoutID As Integer, ByVal itemID As Integer, ByVal itemType As Integer, ByVal expiration As Date, ByVal checkedOut As Boolean, ByVal userId As Integer) As Checkout
-        Dim checkout As New Checkout()
-        checkout.CheckoutID = checkoutID
-        checkout.ItemID = itemID
-        checkout.ItemType = itemType
-        checkout.Expiration = expiration
-        checkout.CheckedOut = checkedOut
-        checkout.UserId = userId
-        Return checkout
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -934,18 +830,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class User
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new User object.
-    '''</summary>
-    Public Shared Function CreateUser(ByVal userID As Integer, ByVal cashDrawerID As Integer) As User
-        Dim user As New User()
-        user.UserID = userID
-        user.CashDrawerID = cashDrawerID
-        Return user
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1016,18 +900,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class DocInstrument
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new DocInstrument object.
-    '''</summary>
-    Public Shared Function CreateDocInstrument(ByVal docInstrumentID As Integer, ByVal documentID As Integer) As DocInstrument
-        Dim docInstrument As New DocInstrument()
-        docInstrument.DocInstrumentID = docInstrumentID
-        docInstrument.DocumentID = documentID
-        Return docInstrument
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1112,19 +984,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Document
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Document object.
-    '''</summary>
-    Public Shared Function CreateDocument(ByVal documentID As Integer, ByVal instrumentID As Integer, ByVal receiptID As Integer) As Document
-        Dim document As New Document()
-        document.DocumentID = documentID
-        document.InstrumentID = instrumentID
-        document.ReceiptID = receiptID
-        Return document
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1307,17 +1166,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class FeeItem
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new FeeItem object.
-    '''</summary>
-    Public Shared Function CreateFeeItem(ByVal feeItemID As Integer) As FeeItem
-        Dim feeItem As New FeeItem()
-        feeItem.FeeItemID = feeItemID
-        Return feeItem
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1360,20 +1208,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Transaction
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Transaction object.
-    '''</summary>
-    Public Shared Function CreateTransaction(ByVal transactionID As Integer, ByVal documentID As Integer, ByVal amount As Decimal, ByVal voidValue As Boolean) As Transaction
-        Dim transaction As New Transaction()
-        transaction.TransactionID = transactionID
-        transaction.DocumentID = documentID
-        transaction.Amount = amount
-        transaction.Void = voidValue
-        Return transaction
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1472,19 +1306,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Image
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Image object.
-    '''</summary>
-    Public Shared Function CreateImage(ByVal imageID As Integer, ByVal documentID As Integer, ByVal pageNumber As Integer) As Image
-        Dim image As New Image()
-        image.ImageID = imageID
-        image.DocumentID = documentID
-        image.PageNumber = pageNumber
-        Return image
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1569,20 +1390,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageDocument
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageDocument object.
-    '''</summary>
-    Public Shared Function CreateePackageDocument(ByVal iD As Integer, ByVal docID As Integer, ByVal documentSequence As Integer, ByVal ePackageID As Integer) As ePackageDocument
-        Dim ePackageDocumentEntity As New ePackageDocument()
-        ePackageDocumentEntity.ID = iD
-        ePackageDocumentEntity.DocID = docID
-        ePackageDocumentEntity.DocumentSequence = documentSequence
-        ePackageDocumentEntity.ePackageID = ePackageID
-        Return ePackageDocumentEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1653,17 +1460,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class eRejectionReason
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new eRejectionReason object.
-    '''</summary>
-    Public Shared Function CreateeRejectionReason(ByVal eRejectionReasonID As Integer) As eRejectionReason
-        Dim eRejectionReasonEntity As New eRejectionReason()
-        eRejectionReasonEntity.eRejectionReasonID = eRejectionReasonID
-        Return eRejectionReasonEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1734,18 +1530,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Receipt
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Receipt object.
-    '''</summary>
-    Public Shared Function CreateReceipt(ByVal receiptID As Integer, ByVal voidValue As Boolean) As Receipt
-        Dim receipt As New Receipt()
-        receipt.ReceiptID = receiptID
-        receipt.Void = voidValue
-        Return receipt
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1816,17 +1600,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class WorkflowTask
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new WorkflowTask object.
-    '''</summary>
-    Public Shared Function CreateWorkflowTask(ByVal taskID As Integer) As WorkflowTask
-        Dim workflowTask As New WorkflowTask()
-        workflowTask.TaskID = taskID
-        Return workflowTask
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1911,18 +1684,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class UserWorkflowTask
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new UserWorkflowTask object.
-    '''</summary>
-    Public Shared Function CreateUserWorkflowTask(ByVal iD As Integer, ByVal taskID As Integer) As UserWorkflowTask
-        Dim userWorkflowTask As New UserWorkflowTask()
-        userWorkflowTask.ID = iD
-        userWorkflowTask.TaskID = taskID
-        Return userWorkflowTask
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -1993,21 +1754,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageImage
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageImage object.
-    '''</summary>
-    Public Shared Function CreateePackageImage(ByVal iD As Integer, ByVal ePackageID As Integer, ByVal documentSequence As Integer, ByVal imageType As Integer, ByVal packageAnnotationsLoaded As Boolean) As ePackageImage
-        Dim ePackageImageEntity As New ePackageImage()
-        ePackageImageEntity.ID = iD
-        ePackageImageEntity.ePackageID = ePackageID
-        ePackageImageEntity.DocumentSequence = documentSequence
-        ePackageImageEntity.ImageType = imageType
-        ePackageImageEntity.packageAnnotationsLoaded = packageAnnotationsLoaded
-        Return ePackageImageEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2106,19 +1852,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class WorkflowTaskActionItem
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new WorkflowTaskActionItem object.
-    '''</summary>
-    Public Shared Function CreateWorkflowTaskActionItem(ByVal iD As Integer, ByVal taskID As Integer, ByVal actionItemID As Integer) As WorkflowTaskActionItem
-        Dim workflowTaskActionItem As New WorkflowTaskActionItem()
-        workflowTaskActionItem.ID = iD
-        workflowTaskActionItem.TaskID = taskID
-        workflowTaskActionItem.ActionItemID = actionItemID
-        Return workflowTaskActionItem
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2175,18 +1908,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class WorkflowStep
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new WorkflowStep object.
-    '''</summary>
-    Public Shared Function CreateWorkflowStep(ByVal stepID As Integer, ByVal isUserDefined As Boolean) As WorkflowStep
-        Dim workflowStep As New WorkflowStep()
-        workflowStep.StepID = stepID
-        workflowStep.IsUserDefined = isUserDefined
-        Return workflowStep
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2257,21 +1978,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class WorkflowTaskStep
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new WorkflowTaskStep object.
-    '''</summary>
-    Public Shared Function CreateWorkflowTaskStep(ByVal iD As Integer, ByVal taskID As Integer, ByVal stepID As Integer, ByVal stepOrder As Integer, ByVal enabledValue As Boolean) As WorkflowTaskStep
-        Dim workflowTaskStep As New WorkflowTaskStep()
-        workflowTaskStep.ID = iD
-        workflowTaskStep.TaskID = taskID
-        workflowTaskStep.StepID = stepID
-        workflowTaskStep.StepOrder = stepOrder
-        workflowTaskStep.Enabled = enabledValue
-        Return workflowTaskStep
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2356,17 +2062,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class Department
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new Department object.
-    '''</summary>
-    Public Shared Function CreateDepartment(ByVal departmentID As Integer) As Department
-        Dim department As New Department()
-        department.DepartmentID = departmentID
-        Return department
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2409,19 +2104,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class WorkflowSchemaTask
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new WorkflowSchemaTask object.
-    '''</summary>
-    Public Shared Function CreateWorkflowSchemaTask(ByVal iD As Integer, ByVal workflowSchemaID As Integer, ByVal taskID As Integer) As WorkflowSchemaTask
-        Dim workflowSchemaTask As New WorkflowSchemaTask()
-        workflowSchemaTask.ID = iD
-        workflowSchemaTask.WorkflowSchemaID = workflowSchemaID
-        workflowSchemaTask.TaskID = taskID
-        Return workflowSchemaTask
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2478,19 +2160,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class ePackageDocumentTax
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new ePackageDocumentTax object.
-    '''</summary>
-    Public Shared Function CreateePackageDocumentTax(ByVal iD As Integer, ByVal ePackageID As Integer, ByVal documentSequence As Integer) As ePackageDocumentTax
-        Dim ePackageDocumentTaxEntity As New ePackageDocumentTax()
-        ePackageDocumentTaxEntity.ID = iD
-        ePackageDocumentTaxEntity.ePackageID = ePackageID
-        ePackageDocumentTaxEntity.DocumentSequence = documentSequence
-        Return ePackageDocumentTaxEntity
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2589,17 +2258,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class FeeInput
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new FeeInput object.
-    '''</summary>
-    Public Shared Function CreateFeeInput(ByVal feeInputID As Integer) As FeeInput
-        Dim feeInput As New FeeInput()
-        feeInput.FeeInputID = feeInputID
-        Return feeInput
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 
@@ -2656,20 +2314,6 @@ End Class
 <DataContractAttribute(IsReference:=True)> _
 Public Class FeeStructure
     Inherits EntityObject
-#Region "Factory Method"
-    '''<summary>
-    '''Create a new FeeStructure object.
-    '''</summary>
-    Public Shared Function CreateFeeStructure(ByVal feeStructureID As Integer, ByVal instrumentID As Integer, ByVal amount As Decimal, ByVal publicTrustTax As Boolean) As FeeStructure
-        Dim feeStructure As New FeeStructure()
-        feeStructure.FeeStructureID = feeStructureID
-        feeStructure.InstrumentID = instrumentID
-        feeStructure.Amount = amount
-        feeStructure.PublicTrustTax = publicTrustTax
-        Return feeStructure
-    End Function
-
-#End Region
 
 #Region "Primitive Properties"
 

@@ -204,7 +204,7 @@ Namespace Domain
                 Return _hasAnnotations
             End Get
             Set(value As Boolean)
-                _isProcessed = value
+                _hasAnnotations = value
             End Set
         End Property
 

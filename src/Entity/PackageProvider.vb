@@ -37,7 +37,9 @@ Namespace DataAccess.Entity
         End Function
 
         Public Overrides Function SaveNewlySubmittedPackage(package As IRequestPackage) As Boolean
-            Return New DataAccess.Sql.PackageProvider().SaveNewlySubmittedPackage(package)
+            Dim provider As New DataAccess.Sql.PackageProvider
+
+            Return provider.SaveNewlySubmittedPackage(package)
         End Function
 
         ''' <summary>
@@ -46,7 +48,8 @@ Namespace DataAccess.Entity
         Public Overrides Function SaveXmlFileInformation(package As IRequestPackage, archiver As PackageFileArchive) As Boolean
             package.XmlFileName = archiver.FileName
             package.XmlRelativePath = archiver.RelativePath
-            Return New DataAccess.Sql.PackageProvider().SaveXmlFileInformation(package)
+            Dim provider As New DataAccess.Sql.PackageProvider
+            Return provider.SaveXmlFileInformation(package)
         End Function
 
         Public Overrides Function IsPackageStatusReceived(ePackageId As Integer) As Boolean
@@ -117,7 +120,8 @@ Namespace DataAccess.Entity
         Public Overrides Function GetStartingWorkflowId(package As IRequestPackage) As Integer
             Dim document = package.FindDocuments.FirstOrDefault
             If document Is Nothing Then Return 0
-            Dim queue = New DataAccess.Sql.WorkflowSqlProvider().GetQueuesForInstrumentType(document.InstrumentCode).FirstOrDefault
+            Dim provider As New DataAccess.Sql.WorkflowSqlProvider
+            Dim queue = provider.GetQueuesForInstrumentType(document.InstrumentCode).FirstOrDefault
             Return If(queue Is Nothing, 0, queue.Id)
         End Function
 
@@ -134,7 +138,8 @@ Namespace DataAccess.Entity
             Repository.Images.RemovePackageImages(package.PackageNumber, True)
             Dim startingQueue = GetStartingWorkflowId(package)
             package.CurrentQueueId = If(startingQueue > 0, CType(startingQueue, Integer?), Nothing)
-            Call New DataAccess.Sql.PackageProvider().ChangeStatusAndQueue(package.ePackageId, StatusType.Received, package.CurrentQueueId)
+            Dim provider As New DataAccess.Sql.PackageProvider
+            provider.ChangeStatusAndQueue(package.ePackageId, StatusType.Received, package.CurrentQueueId)
             package.Status = New Status With {.Description = StatusType.Received}
             Return StatusType.Received
         End Function
@@ -154,7 +159,8 @@ Namespace DataAccess.Entity
                     Repository.History.CreateHistoricalRecord(package, StatusType.Reset)
                 End If
             End If
-            Call New DataAccess.Sql.PackageProvider().VoidReceipt(receiptId)
+            Dim provider As New DataAccess.Sql.PackageProvider
+            provider.VoidReceipt(receiptId)
         End Sub
 
         ''' <summary>
@@ -166,7 +172,8 @@ Namespace DataAccess.Entity
             Repository.Checkouts.CheckIn(requestPackage)
             Repository.Rejections.RemoveRejectionsForPackage(requestPackage)
             Repository.Images.RemovePackageImages(requestPackage.PackageNumber)
-            Call New DataAccess.Sql.PackageProvider().DeletePackage(requestPackage.ePackageId)
+            Dim provider As New DataAccess.Sql.PackageProvider
+            provider.DeletePackage(requestPackage.ePackageId)
         End Sub
 
 

@@ -19,7 +19,7 @@ Public Class PackageProvider
             ' treated as a new package.
             If package.ePackageId > 0 Then
                 'existing package... update it
-                ChangePackage(package)
+                Dim changed = ChangePackage(package)
                 ' Rejections are keyed by the existing package id, so they are written after the
                 ' package row is updated.
                 Repository.Rejections.SavePackageRejections(package, package.Status)
@@ -27,6 +27,7 @@ Public Class PackageProvider
                     'if the package is in 'recorded' (accepted) status then archive it
                     Repository.History.ArchivePackage(package)
                 End If
+                Return changed
 
             Else ' new package... just insert it
                 Return SaveNewlySubmittedPackage(package)
@@ -36,7 +37,6 @@ Public Class PackageProvider
             Return False
         End If
 
-        Return True
     End Function
 
     ''' <summary>
@@ -44,37 +44,50 @@ Public Class PackageProvider
     ''' </summary>
     Public Function SaveNewlySubmittedPackage(ByVal package As IRequestPackage) As Boolean
         Dim id = InsertPackage(package)
+        package.ePackageId = id
         ' The XML row is keyed by the identity returned from the insert, so it has to
         ' follow InsertPackage.
-        package.ePackageId = id
         Return SavePackageXML(id, package.OriginalXmlRequest)
     End Function
 
     Friend Function SaveXmlFileInformation(ByVal package As IRequestPackage) As Boolean
-        Return Update("UPDATE ePackage SET XMLRelativePath = @XMLRelativePath, XMLFileName = @XMLFileName WHERE ePackageID = @ePackageID",
-                      New List(Of IDbDataParameter) From {New Parameter("@XMLRelativePath", DbType.String, package.XmlRelativePath), New Parameter("@XMLFileName", DbType.String, package.XmlFileName),
-                                                          New Parameter("@ePackageID", DbType.Int32, package.ePackageId)}) > 0
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@XMLRelativePath", DbType.String, package.XmlRelativePath))
+        pars.Add(New Parameter("@XMLFileName", DbType.String, package.XmlFileName))
+        pars.Add(New Parameter("@ePackageID", DbType.Int32, package.ePackageId))
+        Return Update("UPDATE ePackage SET XMLRelativePath = @XMLRelativePath, XMLFileName = @XMLFileName WHERE ePackageID = @ePackageID", pars) > 0
     End Function
 
     ''' <summary>
     ''' Sets the status and the queue (Nothing for none) of a package, and the time it entered that queue.
     ''' </summary>
     Friend Sub ChangeStatusAndQueue(ByVal ePackageId As Integer, ByVal status As StatusType, ByVal queueId As Integer?)
-        Update("UPDATE ePackage SET StatusID = @StatusID, WorkflowTaskID = @WorkflowTaskID, QueueDateTime = @QueueDateTime WHERE ePackageID = @ePackageID",
-               New List(Of IDbDataParameter) From {New Parameter("@StatusID", DbType.Int32, status), New Parameter("@WorkflowTaskID", DbType.Int32, queueId),
-                                                   New Parameter("@QueueDateTime", DbType.DateTime, If(queueId.HasValue, CType(Date.Now, Date?), Nothing)), New Parameter("@ePackageID", DbType.Int32, ePackageId)})
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@StatusID", DbType.Int32, status))
+        pars.Add(New Parameter("@WorkflowTaskID", DbType.Int32, queueId))
+        pars.Add(New Parameter("@QueueDateTime", DbType.DateTime, If(queueId.HasValue, CType(Date.Now, Date?), Nothing)))
+        pars.Add(New Parameter("@ePackageID", DbType.Int32, ePackageId))
+        Update("UPDATE ePackage SET StatusID = @StatusID, WorkflowTaskID = @WorkflowTaskID, QueueDateTime = @QueueDateTime WHERE ePackageID = @ePackageID", pars)
     End Sub
 
     Friend Sub DeletePackage(ByVal ePackageId As Integer)
-        Delete("DELETE FROM ePackage WHERE ePackageID = @ePackageID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", DbType.Int32, ePackageId)})
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@ePackageID", DbType.Int32, ePackageId))
+        Delete("DELETE FROM ePackage WHERE ePackageID = @ePackageID", pars)
     End Sub
 
     Friend Sub RecordReceiptPackage(ByVal receiptId As Integer, ByVal ePackageId As Integer)
-        Update("UPDATE Receipts SET ePackageID = @ePackageID WHERE ReceiptID = @ReceiptID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", DbType.Int32, ePackageId), New Parameter("@ReceiptID", DbType.Int32, receiptId)})
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@ePackageID", DbType.Int32, ePackageId))
+        pars.Add(New Parameter("@ReceiptID", DbType.Int32, receiptId))
+        Update("UPDATE Receipts SET ePackageID = @ePackageID WHERE ReceiptID = @ReceiptID", pars)
     End Sub
 
     Friend Sub VoidReceipt(ByVal receiptId As Integer)
-        Update("UPDATE Receipts SET Void = @Void WHERE ReceiptID = @ReceiptID", New List(Of IDbDataParameter) From {New Parameter("@Void", DbType.Boolean, True), New Parameter("@ReceiptID", DbType.Int32, receiptId)})
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@Void", DbType.Boolean, True))
+        pars.Add(New Parameter("@ReceiptID", DbType.Int32, receiptId))
+        Update("UPDATE Receipts SET Void = @Void WHERE ReceiptID = @ReceiptID", pars)
     End Sub
 
     ''' <summary>

@@ -24,15 +24,20 @@ Public Class RejectionsProvider
     End Function
 
     Friend Sub RemoveRejectionsForPackage(ByVal package As IRequestPackage)
-        Delete("DELETE FROM ePackageRejections WHERE ePackageID = @ePackageID", New List(Of IDbDataParameter) From {New Parameter("@ePackageID", package.ePackageId)})
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@ePackageID", DbType.Int32, package.ePackageId))
+        Delete("DELETE FROM ePackageRejections WHERE ePackageID = @ePackageID", pars)
     End Sub
 
     ''' <summary>
     ''' Inserts a reason without an id, updates the one with its id; returns the reason's id.
     ''' </summary>
     Friend Function SaveRejectionReason(ByVal reason As IRecordingError) As Integer
-        Dim pars As New List(Of IDbDataParameter) From {New Parameter("@eRejectionReasonID", reason.RejectionReasonId), New Parameter("@Reason", reason.Message),
-                                                        New Parameter("@Active", reason.IsActive), New Parameter("@SortOrder", reason.SortOrder)}
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@eRejectionReasonID", DbType.Int32, reason.RejectionReasonId))
+        pars.Add(New Parameter("@Reason", DbType.String, reason.Message))
+        pars.Add(New Parameter("@Active", DbType.Boolean, reason.IsActive))
+        pars.Add(New Parameter("@SortOrder", DbType.Int32, reason.SortOrder))
         If reason.RejectionReasonId > 0 Then
             Update("UPDATE eRejectionReasons SET Reason = @Reason, Active = @Active, SortOrder = @SortOrder WHERE eRejectionReasonID = @eRejectionReasonID", pars)
             Return reason.RejectionReasonId
@@ -41,7 +46,9 @@ Public Class RejectionsProvider
     End Function
 
     Friend Sub RemoveRejectionReason(ByVal reason As IRecordingError)
-        Delete("DELETE FROM eRejectionReasons WHERE eRejectionReasonID = @eRejectionReasonID", New List(Of IDbDataParameter) From {New Parameter("@eRejectionReasonID", reason.RejectionReasonId)})
+        Dim pars As New List(Of IDbDataParameter)
+        pars.Add(New Parameter("@eRejectionReasonID", DbType.Int32, reason.RejectionReasonId))
+        Delete("DELETE FROM eRejectionReasons WHERE eRejectionReasonID = @eRejectionReasonID", pars)
     End Sub
 
     Private Function getRejectionParamters(ByVal ePackageId As Integer, ByVal rejection As IRecordingError)

@@ -11,7 +11,7 @@ Imports System.Text.RegularExpressions
 ''' <summary>
 ''' Takes INSERT INTO t (c, ...) VALUES (v, ...) [SELECT SCOPE_IDENTITY()], UPDATE t SET c = v, ...
 ''' WHERE c = v [AND ...], DELETE FROM t WHERE c = v [AND ...] and SELECT c FROM t WHERE c = v
-''' [AND ...]. A value is a parameter (@name) or a number or 'text' literal. Other SQL throws.
+''' [AND ...]. A value is a parameter (@name) or a number literal. Other SQL throws.
 ''' </summary>
 Public Class StandInCommand
     Inherits DbCommand
@@ -183,7 +183,7 @@ Public Class StandInCommand
     End Function
 
     ''' <summary>
-    ''' A constant of the column's type: parameters by name, then number and text literals.
+    ''' A constant of the column's type: parameters by name, then number literals.
     ''' </summary>
     Private Function Value(ByVal prop As EdmProperty, ByVal text As String) As DbExpression
         Dim raw As Object
@@ -191,8 +191,6 @@ Public Class StandInCommand
             Dim index = _parameters.Parameters.IndexOf(text)
             If index < 0 Then Throw New InvalidOperationException("Must declare the scalar variable """ & text & """.")
             raw = _parameters.Parameters(index).Value
-        ElseIf text.StartsWith("'") Then
-            raw = text.Trim("'"c).Replace("''", "'")
         Else
             raw = Decimal.Parse(text, Globalization.CultureInfo.InvariantCulture)
         End If

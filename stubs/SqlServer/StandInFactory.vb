@@ -19,18 +19,13 @@ Public NotInheritable Class StandInFactory
         Return New StandInCommand
     End Function
 
-    Public Overrides Function CreateParameter() As DbParameter
-        Return New SqlClient.SqlParameter
-    End Function
-
     Public Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
         Return If(serviceType Is GetType(DbProviderServices), StandInServices.Instance, Nothing)
     End Function
 End Class
 
 ''' <summary>
-''' SQL Server's provider manifest (so the model's SQL Server types stand), Effort's commands and
-''' database creation.
+''' SQL Server's provider manifest (so the model's SQL Server types stand) and Effort's commands.
 ''' </summary>
 Friend NotInheritable Class StandInServices
     Inherits DbProviderServices
@@ -56,14 +51,6 @@ Friend NotInheritable Class StandInServices
 
     Protected Overrides Function GetDbProviderManifest(ByVal manifestToken As String) As DbProviderManifest
         Return SqlServices.GetProviderManifest(manifestToken)
-    End Function
-
-    Protected Overrides Sub DbCreateDatabase(ByVal connection As DbConnection, ByVal commandTimeout As Integer?, ByVal storeItemCollection As StoreItemCollection)
-        EffortProviderServices.Instance.CreateDatabase(connection, commandTimeout, storeItemCollection)
-    End Sub
-
-    Protected Overrides Function DbDatabaseExists(ByVal connection As DbConnection, ByVal commandTimeout As Integer?, ByVal storeItemCollection As StoreItemCollection) As Boolean
-        Return EffortProviderServices.Instance.DatabaseExists(connection, commandTimeout, storeItemCollection)
     End Function
 End Class
 

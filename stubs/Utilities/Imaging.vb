@@ -16,23 +16,14 @@ Namespace Imaging
     ''' A page image file under the root folder that the resource option names.
     ''' </summary>
     Public Class ImageFileHandler
-        Implements Contracts.IFileHandler(Of Byte())
 
         Public Sub New(ByVal relativePath As String, ByVal fileName As String, ByVal keys As OptionKeys.ResourceKeys)
-            Me.RelativePath = relativePath
-            Me.FileName = fileName
             AbsolutePath = Path.Combine(If(Repository.Options.Value(keys.ResourcePath), String.Empty), relativePath, fileName)
         End Sub
 
-        Public ReadOnly Property FileName As String Implements Contracts.IFileHandler(Of Byte()).FileName
-        Public ReadOnly Property AbsolutePath As String Implements Contracts.IFileHandler(Of Byte()).AbsolutePath
-        Public ReadOnly Property RelativePath As String Implements Contracts.IFileHandler(Of Byte()).RelativePath
+        Public ReadOnly Property AbsolutePath As String
 
-        Public Function Store() As Byte() Implements Contracts.IFileHandler(Of Byte()).Store
-            Throw New NotSupportedException("Page images are only read.")
-        End Function
-
-        Public Function Retrieve() As Byte() Implements Contracts.IFileHandler(Of Byte()).Retrieve
+        Public Function Retrieve() As Byte()
             Return File.ReadAllBytes(AbsolutePath)
         End Function
     End Class

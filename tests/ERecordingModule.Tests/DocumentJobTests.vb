@@ -59,6 +59,7 @@ Public Class DocumentJobTests
         Assert.Empty(Repository.Documents.GetPackageDocuments(-1))
 
         Assert.Equal(0, Repository.Documents.GetDepartment(Nothing))
+        Assert.Equal(-1, Repository.Documents.GetDepartment(0))
         Dim departmentId = TestDatabase.Execute("INSERT INTO Departments (Name) VALUES (@Name) SELECT SCOPE_IDENTITY()", "@Name", "Land Records")
         Assert.Equal(0, Repository.Documents.GetDepartment(departmentId))
         TestDatabase.Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", Keys.eRecordingUsePackageDepartment, "@OptionValue", "yes")

@@ -46,10 +46,11 @@ Namespace DataAccess.Entity
         End Sub
 
         ''' <summary>
-        ''' The package's department when the option eRecording_UsePackageDepartment is "yes" and
-        ''' that department exists; otherwise the option erecording_department.
+        ''' -1 for a department id of zero; the package's department when the option
+        ''' eRecording_UsePackageDepartment is "yes" and that department exists; otherwise the option erecording_department.
         ''' </summary>
         Public Overrides Function GetDepartment(ByVal ePackageDepartmentId As Integer?) As Integer
+            If ePackageDepartmentId = 0 Then Return -1
             If ePackageDepartmentId.HasValue AndAlso Repository.Options.GetValueFromOptions(Keys.eRecordingUsePackageDepartment) = "yes" Then
                 Using context = Repository.GetContext
                     If context.Departments.Any(Function(d) d.DepartmentID = ePackageDepartmentId.Value) Then Return ePackageDepartmentId.Value

@@ -4,14 +4,6 @@ Namespace DataAccess.NonPersistent
 Friend Class ValidationActionProvider
     Inherits AValidationActionProvider
 
-    ''' <summary>
-    ''' Keeps no queue lists: every queue gets the base items, and the helper-images item too when
-    ''' the document has helper images.
-    ''' </summary>
-    Public Overrides Function GetAllItemsByQueue(ByVal queueId As Integer, ByVal hasHelperImages As Boolean) As List(Of IActionItem)
-        Return If(hasHelperImages, GetItemsForDocumentWithHelper(), getBaseActionItems())
-    End Function
-
     Public Overrides Function GetDefaultItemsForDocument() As IEnumerable(Of IActionItem)
         Return getBaseActionItems()
     End Function
