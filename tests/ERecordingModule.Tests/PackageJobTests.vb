@@ -47,6 +47,9 @@ Public Class PackageJobTests
         Dim stored = Repository.Packages.RetrievePackageFromStorage(package.ePackageId)
         Assert.Equal({archive.FileName, archive.RelativePath, "IN01"}, {stored.XmlFileName, stored.XmlRelativePath, stored.SubmittingParty.Code})
         Assert.False(Repository.Packages.SavePackage(New ERequestPackage(Date.Now)))
+        Dim missing = NewRequest("IN-2", vendorId, Date.Now)
+        missing.ePackageId = Integer.MaxValue
+        Assert.False(Repository.Packages.SavePackage(missing))
     End Sub
 
     <Fact>
