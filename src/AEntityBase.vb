@@ -16,12 +16,11 @@ Public MustInherit Class AEntityBase
 
     Public ReadOnly Property IsValid() As Boolean Implements IEntityBase.IsValid
         Get
-            ' Each read of IsValid runs Validate again and walks the children again; nothing is
-            ' cached for callers of this property.
+            ' Each read of IsValid runs Validate again and walks the children again, with a new
+            ' list of errors; nothing is cached for callers of this property.
+            _validityErrors.Clear()
             Dim currentValid As Boolean = Me.Validate()
             Dim childrenValid As Boolean = Me.checkChildrensValidity()
-            ' Set before the result is stored, so a parent that checks this entity later reads
-            ' CurrentValidState and does not validate it a second time.
             _hasBeenValidated = True
             _isValid = currentValid And childrenValid
             Return _isValid
@@ -76,17 +75,17 @@ Public MustInherit Class AEntityBase
         Dim childrenValid As Boolean = True
 
         ' Properties whose type is a generic collection have each item checked. Other properties
-        ' whose type implements IEntityBase are checked only when the runtime value derives from
-        ' AEntityBase.
+        ' whose type implements IEntityBase are checked only when they hold a value that derives
+        ' from AEntityBase.
         For Each prop As PropertyInfo In Me.GetType().GetProperties()
             Dim propertyType As Type = prop.PropertyType
             Dim interfaceType As Type = propertyType.GetInterface("IEntityBase")
 
             If (isPropertyAGenericList(prop)) Then
                 Dim col As Object = prop.GetValue(Me, Nothing)
-                Me.validateListTypes(prop, col)
+                If Not Me.validateListTypes(prop, col) Then childrenValid = False
 
-            ElseIf (interfaceType IsNot Nothing) Then
+            ElseIf (interfaceType IsNot Nothing) AndAlso prop.GetValue(Me, Nothing) IsNot Nothing Then
                 Dim value = DirectCast(prop.GetValue(Me, Nothing), Object)
                 ' The new instance is only used to test its type, so the child's runtime type
                 ' needs a public parameterless constructor.
@@ -114,8 +113,6 @@ Public MustInherit Class AEntityBase
             If isCustomCollection Then
                 Return True
             End If
-
-            Return False
         Next
 
         Return False
@@ -154,6 +151,8 @@ Public MustInherit Class AEntityBase
     Private Function validateListTypes(ByVal prop As PropertyInfo, ByVal list As System.Collections.IEnumerable) As Boolean
         Dim listType As Type = prop.PropertyType
         Dim allValid As Boolean = True
+        ' A list that was never filled (Nothing) holds no invalid item.
+        If list Is Nothing Then Return allValid
 
         For Each obj In list
             ' Items that do not derive from AEntityBase are skipped and do not affect the result.
@@ -171,17 +170,14 @@ Public MustInherit Class AEntityBase
     End Function
 
     Private Function checkValidityAndAddErrors(ByVal baseClass As AEntityBase) As Boolean
-        ' A child not yet validated is validated here and its errors are copied into this entity.
-        ' An already validated child only contributes its stored state, so its errors are not
-        ' copied again.
-        If (Not baseClass.HasBeenValidated) AndAlso (Not baseClass.IsValid) Then
+        ' The child is validated again on every check, so a change made to it since an earlier
+        ' validation counts; an invalid child's errors are copied into this entity.
+        If Not baseClass.IsValid Then
             Me._validityErrors.AddRange(baseClass.ValidityErrors)
             Return False
-        ElseIf (Not baseClass.HasBeenValidated) AndAlso (baseClass.IsValid) Then
-            Return True
         End If
 
-        Return baseClass.CurrentValidState
+        Return True
     End Function
 
     End Class

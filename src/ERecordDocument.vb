@@ -18,7 +18,7 @@ Public Class ERecordDocument
     Private _returnTo As IParty
     Private _uniqueID As Integer = 0
     Private _legal As ILegal
-    Private _assessorNumber As Integer = 0
+    Private _assessorNumber As String = String.Empty
     Private _recordingEndorsement As IRecordingEndorsement
     Private _relatedDocuments As New List(Of IRelatedDocument)
     Private _embeddedFile As IEmbeddedFile
@@ -117,22 +117,21 @@ Public Class ERecordDocument
     End Property
 
     ''' <summary>
-    ''' The setter stores the value in a List field, so the argument has to be a List(Of
-    ''' IRelatedDocument).
+    ''' The setter copies the value into a List field, so any sequence of IRelatedDocument is
+    ''' accepted.
     ''' </summary>
     Public Property RelatedDocuments As System.Collections.Generic.IEnumerable(Of IRelatedDocument) Implements IERecordDocument.RelatedDocuments
         Get
             Return _relatedDocuments
         End Get
         Set(value As System.Collections.Generic.IEnumerable(Of IRelatedDocument))
-            _relatedDocuments = value
+            _relatedDocuments = value?.ToList()
         End Set
     End Property
 
     ''' <summary>
-    ''' The value is stored as an Integer and converted on each access. For example, "0123" reads
-    ''' back as "123", the default reads back as "0", and non-numeric text throws
-    ''' InvalidCastException.
+    ''' The value is stored as the text given, so "0123" or "12-345-A" reads back unchanged; the
+    ''' default is empty.
     ''' </summary>
     Public Property AssessorsNumber As String Implements IERecordDocument.AssessorsNumber
         Get

@@ -16,9 +16,8 @@ Public Class Repository
     ''' </summary>
     Public Shared Sub CreateConnectionString(ByVal serverName As String, ByVal databaseName As String)
         ' The setting is a format template where {0} takes the server name and {1} the database
-        ' name. The filled string is written back over the template.
-        My.Settings.eRecordingClientConnectionString = String.Format(My.Settings.eRecordingClientConnectionString, serverName, databaseName)
-        ConnectionInfo = My.Settings.eRecordingClientConnectionString
+        ' name. The template stays in the setting, so a later call fills it again.
+        ConnectionInfo = String.Format(My.Settings.eRecordingClientConnectionString, serverName, databaseName)
 
         Utilities.Repository.CreateConnectionString(ConnectionInfo)
     End Sub
@@ -39,9 +38,8 @@ Public Class Repository
     ''' </summary>
     Public Shared Sub CreateConnectionString(ByVal serverName As String, ByVal databaseName As String, ByVal userName As String, ByVal password As String)
         ' Uses the server template, with {0} for the server, {1} for the database, {2} for the
-        ' user name and {3} for the password.
-        My.Settings.eRecordingServerConnectionString = String.Format(My.Settings.eRecordingServerConnectionString, serverName, databaseName, userName, password)
-        ConnectionInfo = My.Settings.eRecordingServerConnectionString
+        ' user name and {3} for the password. The template stays in the setting.
+        ConnectionInfo = String.Format(My.Settings.eRecordingServerConnectionString, serverName, databaseName, userName, password)
 
         Utilities.Repository.CreateConnectionString(ConnectionInfo)
     End Sub
@@ -50,10 +48,9 @@ Public Class Repository
     ''' Need to set the connection string before using this
     ''' </summary>
     Public Shared Sub CreateConnectionString(ByVal connectionString As String)
-        ' Takes a complete provider connection string without formatting and stores it in the
-        ' client setting, replacing any template there.
-        My.Settings.eRecordingClientConnectionString = connectionString
-        ConnectionInfo = My.Settings.eRecordingClientConnectionString
+        ' Takes a complete provider connection string without formatting; the client template in
+        ' the settings is left as it is.
+        ConnectionInfo = connectionString
 
         Utilities.Repository.CreateConnectionString(ConnectionInfo)
     End Sub

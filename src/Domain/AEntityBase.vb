@@ -39,11 +39,11 @@ Public MustInherit Class AEntityBase
     Public ReadOnly Property IsValid() As Boolean Implements IEntityBase.IsValid
         Get
 
+            ' Each read starts a new list of errors, so messages are not repeated.
+            _validityErrors.Clear()
             Dim isSelfValid As Boolean = Validate()
             Dim areChildrenValid = checkChildrensValidity()
 
-            ' A parent that reaches this entity later sees this flag. It then reuses
-            ' CurrentValidState and does not copy these errors a second time.
             _hasBeenValidated = True
 
             ' Both results are computed before they are combined, so children are checked even
@@ -129,9 +129,9 @@ Public MustInherit Class AEntityBase
                     ' An invalid item makes the entity invalid, as an invalid child entity does.
                     If Not validateListTypes(prop, listObj) Then nullableOutput = False
 
-                ElseIf interfaceType IsNot Nothing Then 'is an entity base class
+                ElseIf interfaceType IsNot Nothing AndAlso prop.GetValue(Me, Nothing) IsNot Nothing Then 'is an entity base class
                     Dim instantiatedObject As Object = prop.GetValue(Me, Nothing)
-                    ' The child property must not be Nothing, and its runtime type needs a public
+                    ' A child left as Nothing is skipped. The child's runtime type needs a public
                     ' parameterless constructor.
                     Dim childObj As Object = Activator.CreateInstance(instantiatedObject.GetType)
 
@@ -239,18 +239,14 @@ Public MustInherit Class AEntityBase
     End Function
 
     ''' <summary>
-    ''' A child's errors are copied only on its first validation. A child shared by several parents
-    ''' contributes its messages once.
+    ''' The child is validated again on every check, so a change made to it since an earlier
+    ''' validation counts, and its current errors are copied.
     ''' </summary>
     Private Function checkValidityAndAddErrors(ByVal baseClass As AEntityBase) As Boolean
         Dim baseIsValid As Boolean = False
 
-        If Not baseClass.HasBeenValidated Then
-            baseIsValid = baseClass.IsValid
-            _validityErrors.AddRange(baseClass.ValidityErrors)
-        Else
-            baseIsValid = baseClass.CurrentValidState
-        End If
+        baseIsValid = baseClass.IsValid
+        _validityErrors.AddRange(baseClass.ValidityErrors)
 
         Return baseIsValid
     End Function

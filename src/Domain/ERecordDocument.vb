@@ -148,9 +148,8 @@ Namespace Domain
                 Return DirectCast(Me._relatedDocuments, System.Collections.Generic.IEnumerable(Of Domain.IRelatedDocument))
             End Get
             Set(value As System.Collections.Generic.IEnumerable(Of Domain.IRelatedDocument))
-                ' At runtime the value must be a List(Of IRelatedDocument). An array or a LINQ
-                ' query throws InvalidCastException even though the property type accepts it.
-                Me._relatedDocuments = DirectCast(value, List(Of IRelatedDocument))
+                ' Any sequence is copied into the list, so an array or a LINQ query is accepted.
+                Me._relatedDocuments = value?.ToList()
             End Set
         End Property
 

@@ -146,11 +146,10 @@ Namespace Domain
 
         Public Property OriginalXmlRequest() As String Implements Domain.IRequestPackage.OriginalXmlRequest
             Get
-                ' Both get and set intern the text, so equal request strings share one instance.
-                Return String.Intern(Me._originalXml)
+                Return Me._originalXml
             End Get
             Set(value As String)
-                Me._originalXml = String.Intern(value)
+                Me._originalXml = value
             End Set
         End Property
 
@@ -222,8 +221,8 @@ Namespace Domain
 
                 _queueManager = value
                 ' From here on, each completed queue move on the new manager writes CurrentQueueId
-                ' through UpdateQueueId.
-                AddHandler _queueManager.MoveToNextQueueCompleted, AddressOf Me.UpdateQueueId
+                ' through UpdateQueueId. Setting Nothing leaves the package without a manager.
+                If value IsNot Nothing Then AddHandler _queueManager.MoveToNextQueueCompleted, AddressOf Me.UpdateQueueId
             End Set
         End Property
 
@@ -363,6 +362,8 @@ Namespace Domain
                     End If
                     ' Clears the stored request XML so the instance no longer holds that text.
                     Me.OriginalXmlRequest = String.Empty
+                    ' Detaches from the queue manager, so it no longer holds or updates this package.
+                    Me.QueueManager = Nothing
 
                     GC.Collect()
                     GC.WaitForPendingFinalizers()

@@ -84,7 +84,7 @@ Namespace Domain
         ''' </summary>
         Public ReadOnly Property IsAuthorized As Boolean
             Get
-                If Me.FilterType = PackageFilterType.PendingInQueue Or Me.FilterType = PackageFilterType.PendingOnly Or Me.FilterType = PackageFilterType.PendingWithinRangeInQueue Then
+                If Me.FilterType = PackageFilterType.PendingInQueue Or Me.FilterType = PackageFilterType.PendingOnly Or Me.FilterType = PackageFilterType.PendingWithinRange Or Me.FilterType = PackageFilterType.PendingWithinRangeInQueue Then
 
                     If Me.User IsNot Nothing AndAlso Me.QueueId > 0 Then
                         Return Repository.Workflows.IsUserAuthorizedForQueue(Me.QueueId, Me.User.UserID)

@@ -135,9 +135,9 @@ Namespace Domain
         ' Adjacent phases in the same group are merged: the earlier phase's documents are appended
         ' to the later one, and the earlier phase is dropped. This changes the input definitions'
         ' Documents lists. A phase is kept only when the next phase's group differs, or when it is
-        ' a termination. Anything after the first termination is ignored. For example, priorities
-        ' 1, 2 and 99 in groups A, A and B give phases 2 and 99, where phase 2 also holds phase
-        ' 1's documents. An empty input gives an empty list.
+        ' a termination or the last one. Anything after the first termination is ignored. For
+        ' example, priorities 1, 2 and 99 in groups A, A and B give phases 2 and 99, where phase 2
+        ' also holds phase 1's documents. An empty input gives an empty list.
         For i = 1 To definitions.Count - 1
           Dim d = definitions(i)
           Dim currentDef = definitions(i - 1)
@@ -148,7 +148,7 @@ Namespace Domain
             'skip to the next but transfer the documents over
             d.Documents.AddRange(currentDef.Documents)
           End If
-          If d.Queue.IsTermination Then
+          If d.Queue.IsTermination OrElse i = definitions.Count - 1 Then
             list.Add(d)
             Exit For
           End If

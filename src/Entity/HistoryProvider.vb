@@ -8,7 +8,7 @@ Public Class HistoryProvider
         ' A new Sql provider is created on every call to do the archiving.
         Dim provider As New ERecordingModule.Sql.HistoryProvider
 
-        provider.ArchivePackage(package)
+        Return provider.ArchivePackage(package)
 
     End Function
 

@@ -5,7 +5,7 @@ Public Class InstrumentsProvider
     Inherits AInstrumentProvider
 
     Public Overrides Function GetInstrumentTypes() As IEnumerable(Of IInstrumentType)
-        Dim db As brateno_eRecordingEntities = DataController.GetContext()
+        Using db As brateno_eRecordingEntities = DataController.GetContext()
         ' Projects only three columns, so no other Instrument fields are read.
         Dim data = From instr In db.Instruments
                    Select instr.Code, instr.Name, instr.InstrumentID
@@ -19,6 +19,7 @@ Public Class InstrumentsProvider
         Next
 
         Return instruments
+        End Using
     End Function
 End Class
 End Namespace

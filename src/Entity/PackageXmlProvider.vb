@@ -6,7 +6,7 @@ Namespace DataAccess.Entity
 
         Public Overrides Function GetXmlForPackage(package As IRequestPackage) As String
 
-            Dim db = Repository.GetContext()
+            Using db = Repository.GetContext()
 
             Dim xml = (From packageXml In db.ePackageXML Where packageXml.ePackageID = package.ePackageId Select packageXml.FullXML).FirstOrDefault()
 
@@ -16,6 +16,7 @@ Namespace DataAccess.Entity
             End If
 
             Return String.Empty
+            End Using
         End Function
 
         Friend Overrides Sub RemoveXmlPackage(package As IRequestPackage)

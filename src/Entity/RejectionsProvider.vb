@@ -8,7 +8,7 @@ Namespace DataAccess.Entity
 
 
         Public Overrides Function GetRejectionReasons() As IEnumerable(Of IRecordingError)
-            Dim db = Repository.GetContext()
+            Using db = Repository.GetContext()
             Dim reasons = From rej In db.eRejectionReasons Select rej
 
             Dim results As New List(Of IRecordingError)
@@ -19,6 +19,7 @@ Namespace DataAccess.Entity
             Next
 
             Return results
+            End Using
         End Function
 
         ''' <summary>

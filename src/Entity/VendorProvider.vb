@@ -12,7 +12,9 @@ Public Class VendorProvider
 
         ' FirstOrDefault yields Nothing when no username matches, and only one row is taken if
         ' usernames repeat.
-        vndr = Repository.GetContext.eVendors.Where(Function(vendor) vendor.Username = username).FirstOrDefault
+        Using db = Repository.GetContext
+        vndr = db.eVendors.Where(Function(vendor) vendor.Username = username).FirstOrDefault
+        End Using
 
         If Not vndr Is Nothing Then
             If vndr.Password = password.Hash Then Return True
@@ -22,23 +24,29 @@ Public Class VendorProvider
 
 
     Public Overrides Function GetVendor(ByVal code As String) As IVendor
-        Dim evendor = Repository.GetContext.eVendors.Where(Function(vendor) vendor.VendorCode = code).FirstOrDefault
+        Using db = Repository.GetContext
+        Dim evendor = db.eVendors.Where(Function(vendor) vendor.VendorCode = code).FirstOrDefault
         Return evendor.ToVendor
+        End Using
     End Function
 
     Public Overrides Function GetVendor(ByVal id As Integer) As IVendor
-        Dim evendor = Repository.GetContext.eVendors.Where(Function(vendor) vendor.eVendorID = id).FirstOrDefault
+        Using db = Repository.GetContext
+        Dim evendor = db.eVendors.Where(Function(vendor) vendor.eVendorID = id).FirstOrDefault
         Return evendor.ToVendor
+        End Using
     End Function
 
     Public Overrides Function GetVendors() As IEnumerable(Of IVendor)
-        Dim Evendors = From vendor In Repository.GetContext.eVendors
+        Using db = Repository.GetContext
+        Dim Evendors = From vendor In db.eVendors
         Dim vendorObjs As New List(Of IVendor)
         ' The query runs here, and every vendor row is converted into a list held in memory.
         For Each vendor In Evendors
             vendorObjs.Add(vendor.ToVendor)
         Next
         Return vendorObjs
+        End Using
     End Function
 
 
@@ -61,8 +69,10 @@ Public Class VendorProvider
     ''' </summary>
     Public Overrides Function GetVendor(ByVal username As String, ByVal password As String) As IVendor
         Dim hashed = password.Hash
-        Dim evendor = Repository.GetContext.eVendors.Where(Function(vendor) vendor.Username = username And vendor.Password = hashed).FirstOrDefault
+        Using db = Repository.GetContext
+        Dim evendor = db.eVendors.Where(Function(vendor) vendor.Username = username And vendor.Password = hashed).FirstOrDefault
         Return evendor.ToVendor
+        End Using
     End Function
 
     ''' <summary>

@@ -4,9 +4,9 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The module's settings. The connection-string templates and ApplicationId are user-scoped,
-    ''' because Repository assigns them; the provider settings name the class that Repository
-    ''' creates for each slot.
+    ''' The module's settings. The connection-string templates and ApplicationId are user-scoped;
+    ''' Repository assigns ApplicationId and fills a template into ConnectionInfo. The provider
+    ''' settings name the class that Repository creates for each slot.
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase

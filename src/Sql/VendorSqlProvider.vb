@@ -24,7 +24,7 @@ Public Class VendorSqlProvider
     Friend Function ChangeVendorInfo(ByVal changedVendor As IVendor) As Boolean
         ' The vendor's Id selects the row, and every listed column is overwritten with the values
         ' on changedVendor as they are.
-        Update("UPDATE eVendors SET VendorName = @VendorName, VendorCode = @VendorCode, CustomerID = @CustomerID, eRejectionString = @eRejectionString, PaymentType = @PaymentType WHERE eVendorID = @eVendorID", getVendorParameters(changedVendor))
+        Return Update("UPDATE eVendors SET VendorName = @VendorName, VendorCode = @VendorCode, CustomerID = @CustomerID, eRejectionString = @eRejectionString, PaymentType = @PaymentType WHERE eVendorID = @eVendorID", getVendorParameters(changedVendor)) > 0
     End Function
 
 

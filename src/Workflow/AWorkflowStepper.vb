@@ -25,8 +25,8 @@ Public MustInherit Class AWorkflowStepper
     End Sub
 
     ''' <summary>
-    ''' Returns Completed or Cancelled from the last step run, and Running if no step ran or the
-    ''' first one neither completed nor cancelled.
+    ''' Returns the status of the last step run, so a step that fails or cancels stops the rest and
+    ''' its status is returned; Running if no step ran.
     ''' </summary>
     Public Function PerformStep() As TypeDefinition.StepStatus Implements IWorkflowStepper.PerformStep
         Dim _returnStatus As TypeDefinition.StepStatus = TypeDefinition.StepStatus.Running
@@ -42,6 +42,7 @@ Public MustInherit Class AWorkflowStepper
                     _returnStatus = TypeDefinition.StepStatus.Cancelled
                     Me.StopProcess(String.Empty)
                 Else
+                    _returnStatus = _tempStatus
                     StopProcess(String.Empty)
                 End If
             End If

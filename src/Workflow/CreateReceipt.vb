@@ -66,11 +66,11 @@ Namespace Workflow
             End If
 
             Using context As brateno_eRecordingEntities = Repository.GetContext
-                ' Details read as the message, then in parentheses the message again and, when
-                ' present, the inner exception after ";  ". For example: "Timeout (Timeout;
+                ' Details read as the message, then in parentheses its stack trace and, when
+                ' present, the inner exception after ";  ". For example: "Timeout (   at ...;
                 ' System.Exception: ...)". The time is local time.
                 addHistory = New ePackageHistory With {.DateTime = Now(), _
-                                                        .Details = errorFound.Message & " (" & errorFound.Message & errorMessage & ")", _
+                                                        .Details = errorFound.Message & " (" & errorFound.StackTrace & errorMessage & ")", _
                                                         .ePackageID = ePackageId, _
                                                         .StatusID = 5, _
                                                         .UserID = CInt(Manager.BrateNoUser.UserID), _

@@ -57,6 +57,17 @@ Public Class DocumentJobTests
         Assert.Equal(29.5D, documents(0).TotalAmount())
         Assert.Empty(documents(1).TransactionFees)
         Assert.Empty(Repository.Documents.GetPackageDocuments(-1))
+        Dim fromArrays As New Domain.BrateNo.Document With {.Images = New Domain.Contracts.IDocumentImage() {}, .TransactionFees = New IFee() {}}
+        Assert.Equal(0D, fromArrays.TotalAmount())
+        Assert.Empty(New ERecordDocument With {.RelatedDocuments = New IRelatedDocument() {}}.RelatedDocuments)
+
+        TestDatabase.Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", "use_long_time_format", "@OptionValue", "yes")
+        fromArrays.RecordedDate = New Date(2026, 8, 3, 14, 5, 37)
+        Repository.Options.DeleteOptionRow("use_long_time_format")
+        Assert.Equal(New Date(2026, 8, 3, 14, 5, 0), fromArrays.RecordedDate.Value)
+        TestDatabase.Execute("INSERT INTO Options (OptionKey, OptionValue) VALUES (@OptionKey, @OptionValue)", "@OptionKey", "use_long_time_format", "@OptionValue", "yes")
+        Assert.Equal(New Date(2026, 8, 3, 14, 5, 37), fromArrays.RecordedDate.Value)
+        Repository.Options.DeleteOptionRow("use_long_time_format")
 
         Assert.Equal(0, Repository.Documents.GetDepartment(Nothing))
         Assert.Equal(-1, Repository.Documents.GetDepartment(0))
@@ -100,9 +111,13 @@ Public Class DocumentJobTests
     <Fact>
     Public Sub MergeMakesOneTiffPerDocumentFromItsPages()
         Dim package = RecordedPackage("TIF-1")
+        Dim unrecorded As New ERecordDocument With {.Sequence = 3}
+        unrecorded.EmbeddedFile.DocumentImages.Add(New EmbeddedDocument With {.ePackageId = package.ePackageId, .DocumentSequence = 3, .DocumentType = EmbeddedDocumentType.Primary})
+        package.Package.Documents.Add(unrecorded)
         Dim merger As New Domain.BrateNo.DocumentRecordingMerger
         merger.Merge(package)
-        Dim frames = package.Package.Documents.Select(Function(d)
+        Assert.Empty(unrecorded.EmbeddedFile.PrimaryImage.EncodedFile)
+        Dim frames = package.Package.Documents.Take(2).Select(Function(d)
                                                           Using tiff = Drawing.Image.FromStream(New IO.MemoryStream(Convert.FromBase64String(d.EmbeddedFile.PrimaryImage.EncodedFile)))
                                                               Return tiff.GetFrameCount(Imaging.FrameDimension.Page)
                                                           End Using

@@ -23,6 +23,11 @@ Public Class HelperJobTests
         Assert.False(package.IsValid)
         Assert.Equal({"Package# V-1 cannot be processed due to grantor missing", "Documents within this Package are not approved.",
                       "The document @ index:2 has an invalid item (Action Labels are placed).", "The document @ index:2 has not been approved or disapproved."}, package.ValidityErrors.ToArray())
+        Assert.False(package.IsValid)
+        Assert.Equal(4, package.ValidityErrors.Count)
+        pending.IsApproved = True
+        Assert.True(package.IsValid)
+        Assert.True(New ERequestPackage(Date.Now).IsValid)
 
         Assert.False(New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.Sequence = 3}}}.IsValid)
         Dim approved As New ERequestPackage(Date.Now) With {.Package = New Package With {.Documents = New List(Of IERecordDocument) From {New ERecordDocument With {.IsApproved = True}}}}

@@ -39,7 +39,9 @@ Public Class PackageJobTests
         Assert.Equal("IN-1", APackageProvider.GetPackageNumber(package.ePackageId))
         Assert.Equal(package.OriginalXmlRequest, Repository.PackageXML.GetXmlForPackage(package))
 
+        package.OriginalXmlRequest = Nothing
         Dim archive = Repository.History.ArchivePackage(package)
+        Assert.Equal("<PRIA_REQUEST><PACKAGE>IN-1</PACKAGE></PRIA_REQUEST>", package.OriginalXmlRequest)
         Assert.True(Repository.Packages.SaveXmlFileInformation(package, archive))
         package.Status = New Status With {.Description = StatusType.Rejected, .Errors = New List(Of IRecordingError) From {New RecordingError With {.RejectionReasonId = 1, .Message = "unsigned"}}}
         Assert.True(Repository.Packages.SavePackage(package))
@@ -74,6 +76,7 @@ Public Class PackageJobTests
         Assert.Equal({inQueue, outOfRange}, listed(Repository.Packages.GetPackagesForQueue(queueFilter)).OrderBy(Function(id) id).ToArray())
         Dim rangeFilter As New PackageFilter With {.Pending = True, .BeginRange = New Date(2026, 6, 1), .EndRange = New Date(2026, 6, 30)}
         Assert.Equal({inQueue}, listed(Repository.Packages.GetPackagesForQueue(rangeFilter)))
+        Assert.False(rangeFilter.IsAuthorized)
         Assert.Equal({accepted}, listed(Repository.Packages.GetPackagesForQueue(New PackageFilter With {.Accepted = True})))
         Assert.Equal({rejected}, listed(Repository.Packages.GetPackagesForQueue(New PackageFilter With {.Rejected = True})))
         Assert.Equal({outOfRange, inQueue}, listed(Repository.Packages.GetAll(ProcessType.NoXML)))
@@ -112,6 +115,8 @@ Public Class PackageJobTests
         Assert.True(package.IsRehydrated)
         Assert.Equal("VW-1", package.Package.Number)
         Assert.NotNull(package.QueueManager)
+        package.QueueManager = Nothing
+        Assert.Null(package.QueueManager)
         Assert.Equal("VW-1", APackageProvider.GetPackageNumber(id))
         Assert.Null(APackageProvider.GetPackageNumber(-1))
     End Sub

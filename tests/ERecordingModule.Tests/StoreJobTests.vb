@@ -14,6 +14,12 @@ Public Class StoreJobTests
     Public Sub ConnectFillsTheTemplatesAndLoadsTheModel()
         Assert.Equal("Data Source=test-sql;Initial Catalog=eRecordingTests;Integrated Security=True;MultipleActiveResultSets=True", Repository.ConnectionInfo)
         Assert.Equal("Tests", Repository.ApplicationId)
+        For Each server In {"other-sql", "test-sql"}
+            Repository.CreateConnectionString(server, "eRecordingTests", "clerk", "pw")
+            Assert.StartsWith("Data Source=" & server & ";", Repository.ConnectionInfo)
+            Repository.CreateConnectionString(server, "eRecordingTests")
+            Assert.StartsWith("Data Source=" & server & ";", Repository.ConnectionInfo)
+        Next
         Using context = Repository.GetContext()
             Dim container = context.MetadataWorkspace.GetEntityContainer("brateno_eRecordingEntities", DataSpace.CSpace)
             Assert.Equal(29, container.BaseEntitySets.Count)
@@ -54,6 +60,7 @@ Public Class StoreJobTests
         Repository.Checkouts.CheckIn(package)
         TestDatabase.UseClerk(2)
         Assert.True(Repository.Checkouts.CanAccess(package))
+        Assert.True(New DataAccess.Test.CheckoutTestProvider().CanAccess(package))
     End Sub
 
     <Fact>

@@ -104,6 +104,9 @@ Public Class WorkflowJobTests
         package.QueueManager.MoveToNextQueue()
         package.QueueManager.MoveToNextQueue()
         Assert.Equal("Done", package.QueueManager.CurrentQueue.Name)
+        Dim withoutTermination As New QueueManager(Nothing, Nothing)
+        withoutTermination.AddWorkflowsToQueues(ids.Take(2).Select(Function(id) CType(New QueueDefinition(Repository.Workflows.FindQueue(id), document, Nothing), IQueueDefinition)).ToList())
+        Assert.Equal({"Intake", "Review"}, withoutTermination.QueuePhases.Select(Function(phase) phase.Queue.Name).ToArray())
 
         Dim clerk As New BrateNoUser("clerk31", 31, "Clerk 31", "Recording", 1, 31)
         Assert.True(Repository.Workflows.IsUserAuthorizedForQueue(ids(0), 31))

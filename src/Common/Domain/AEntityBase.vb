@@ -26,11 +26,11 @@ Namespace Common.Domain
     ''' </summary>
     Public ReadOnly Property IsValid As Boolean Implements IEntityBase.IsValid
       Get
+        ' Each read starts a new list of errors, so messages are not repeated.
+        _validityErrors.Clear()
         Dim m_IsValidFromMe = Validate()       'Self Validation
         Dim m_IsValidFromChildren = _CheckChildrensValidity()       'Children Validation
 
-        ' This flag lets a parent that reaches this entity later reuse CurrentValidState instead
-        ' of copying these errors a second time.
         _hasBeenValidated = True
         ' Both checks have already run, so And costs nothing extra over AndAlso here.
         _isValid = m_IsValidFromMe And m_IsValidFromChildren
@@ -112,13 +112,14 @@ Namespace Common.Domain
           'Handle property value if it is a list
           If (_IsPropertyAGenericList(propInfo)) Then
             Dim iPropValue = propInfo.GetValue(Me, Nothing)
-            ' List items are checked so that their errors are gathered into this entity's list.
-            _ValidateListTypes(iPropValue)
+            ' List items are checked so that their errors are gathered into this entity's list, and
+            ' an invalid item makes this entity invalid.
+            If Not _ValidateListTypes(iPropValue) Then m_CurrentAggregatedValidity = False
 
-          ElseIf (Not interfaceImplemented Is Nothing) Then
+          ElseIf (Not interfaceImplemented Is Nothing) AndAlso propInfo.GetValue(Me, Nothing) IsNot Nothing Then
             Dim obj As Object = propInfo.GetValue(Me, Nothing)
-            ' This needs a non-null property value whose runtime type has a public parameterless
-            ' constructor.
+            ' A property left as Nothing is skipped. The value's runtime type needs a public
+            ' parameterless constructor.
             Dim instance = Activator.CreateInstance(obj.GetType())
             Dim isSubclass As Boolean = instance.GetType().IsSubclassOf(GetType(AEntityBase))
 
@@ -141,8 +142,8 @@ Namespace Common.Domain
     End Function
 
     ''' <summary>
-    ''' The answer comes from the first interface GetInterfaces returns, because both branches
-    ''' return. The property type must also have generic arguments.
+    ''' True when any implemented interface is a generic collection. The property type must also
+    ''' have generic arguments.
     ''' </summary>
     Private Function _IsPropertyAGenericList(ByVal prop As PropertyInfo) As Boolean
 
@@ -150,8 +151,6 @@ Namespace Common.Domain
       For Each interfaceType As Type In prop.PropertyType.GetInterfaces()
         If interfaceType.IsGenericType AndAlso _IsCollectionType(interfaceType.GetGenericTypeDefinition()) AndAlso prop.PropertyType.GetGenericArguments.Count > 0 Then
           Return True
-        Else
-          Return False
         End If
       Next
 
@@ -185,12 +184,14 @@ Namespace Common.Domain
     ''' </summary>
     Private Function _ValidateListTypes(ByVal list As System.Collections.IEnumerable) As Boolean
       Dim isValid As Boolean = True
+      ' A list that was never filled (Nothing) holds no invalid item.
+      If list Is Nothing Then Return isValid
 
       For Each obj As Object In list
         Dim isSubclass As Boolean = obj.[GetType]().IsSubclassOf(GetType(AEntityBase))
         If isSubclass Then
           Dim baseClass As AEntityBase = DirectCast(obj, AEntityBase)
-          isValid = _CheckValidityAndAddErrors(baseClass)
+          isValid = _CheckValidityAndAddErrors(baseClass) And isValid
         End If
       Next
 
@@ -198,18 +199,14 @@ Namespace Common.Domain
     End Function
 
     ''' <summary>
-    ''' A child is validated and has its errors copied only the first time. Later calls return its
-    ''' stored state, so a child reached twice does not add duplicate messages.
+    ''' A child is validated again on every check, so a change made to it since an earlier
+    ''' validation counts, and its current errors are copied.
     ''' </summary>
     Private Function _CheckValidityAndAddErrors(ByVal baseClass As AEntityBase) As Boolean
       Dim isValid As Boolean
 
-      If Not baseClass.HasBeenValidated Then
-        isValid = baseClass.IsValid
-        _validityErrors.AddRange(baseClass.ValidityErrors)
-      Else
-        isValid = baseClass.CurrentValidState
-      End If
+      isValid = baseClass.IsValid
+      _validityErrors.AddRange(baseClass.ValidityErrors)
 
       Return isValid
     End Function

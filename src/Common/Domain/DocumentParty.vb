@@ -50,7 +50,7 @@ Namespace Common.Domain
         ElseIf Not String.IsNullOrEmpty(_unParsedName) Then
           Dim name = _unParsedName
 
-          If _shouldUpperCase Then Return name.ToUpper
+          If _shouldUpperCase Then Return name.ToUpper.Trim
 
           Return name.Trim
         Else

@@ -155,12 +155,11 @@ Namespace Common.Domain
                 Return _relatedDocuments
             End Get
             Set(ByVal value As IEnumerable(Of IRelatedDocument))
-                _relatedDocuments = value
+                _relatedDocuments = value?.ToList()
             End Set
         End Property
         ''' <summary>
-        ''' The setter takes any IEnumerable but the field is a List, so the value assigned must be
-        ''' a List(Of IRelatedDocument) or the assignment fails at run time.
+        ''' The setter takes any IEnumerable and copies it into this List.
         ''' </summary>
         Private _relatedDocuments As List(Of IRelatedDocument) = New List(Of Interfaces.IRelatedDocument)
 

@@ -30,7 +30,7 @@ Friend Class CheckoutProvider
         Else
             ' Only reached when another user, or this user on another workstation, holds an
             ' unexpired lock.
-            Throw New InvalidOperationException(String.Format("Package is already checked out to: {0} on workstation: {1}", _state.User.FullName, _state.Workstation))
+            Throw New InvalidOperationException(String.Format("Package is already checked out to: {0} on workstation: {1}", _state.User?.FullName, _state.Workstation))
         End If
     End Sub
 

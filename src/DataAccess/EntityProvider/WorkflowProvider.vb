@@ -46,7 +46,7 @@ Namespace DataAccess.Entity
         ''' </summary>
         ''' <returns>List of WorkflowTaskEntity that match the specific type defined.</returns>
         Public Overrides Function GetAllQueues(ByVal taskType As Utilities.Workflow.WorkflowTaskType) As List(Of Utilities.Workflow.IWorkflowTask)
-            Dim db = Repository.GetContext
+            Using db = Repository.GetContext
             ' The enum is turned into its Integer value before the query, so the comparison is
             ' made against the numeric Type column.
             Dim taskTypeId As Integer = CInt(taskType)
@@ -64,6 +64,7 @@ Namespace DataAccess.Entity
                 Next
             End If
             Return queuTasks
+            End Using
 
         End Function
         Public Overrides Function FindQueue(ByVal queueId As Integer) As IWorkflowTask

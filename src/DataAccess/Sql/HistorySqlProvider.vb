@@ -6,6 +6,7 @@ Class HistorySqlProvider
 
     Public Function CreateRecord(ByVal record As IHistoricalRecord) As Boolean
         Dim resultId = Insert(Of Integer)("INSERT INTO ePackageHistory (StatusID, ePackageID, DateTime, UserID, Title, Details, Workstation) VALUES (@StatusID,@ePackageID,@DateTime,@UserID,@Title,@Details,@Workstation) SELECT SCOPE_IDENTITY()", GetHistoryParameters(record))
+        Return resultId > 0
     End Function
 
     ''' <summary>

@@ -10,7 +10,7 @@ Namespace DataAccess.SqlProviders
         ''' The timestamp comes from this machine's local clock at insert time, not from the record.
         ''' </summary>
         Public Function CreateRecord(record As IHistoricalRecord) As Boolean
-            Insert(Of Integer)("INSERT INTO ePackageHistory (StatusID, ePackageID, DateTime, UserID, Title, Details, Workstation) VALUES (@StatusID,@ePackageID,@DateTime,@UserID,@Title,@Details,@Workstation) SELECT SCOPE_IDENTITY()", _GetHistoryParameters(record))
+            Return Insert(Of Integer)("INSERT INTO ePackageHistory (StatusID, ePackageID, DateTime, UserID, Title, Details, Workstation) VALUES (@StatusID,@ePackageID,@DateTime,@UserID,@Title,@Details,@Workstation) SELECT SCOPE_IDENTITY()", _GetHistoryParameters(record)) > 0
 
         End Function
 

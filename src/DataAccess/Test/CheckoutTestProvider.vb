@@ -6,7 +6,7 @@ Namespace DataAccess.Test
 
         ''' <summary>
         ''' Shared by every instance and kept for the life of the process; built on the first
-        ''' CheckIn or CheckOut from the packages in the repository.
+        ''' CheckIn, CheckOut or CanAccess from the packages in the repository.
         ''' </summary>
         Shared staticData As List(Of ICheckoutState(Of IRequestPackage))
 
@@ -44,6 +44,8 @@ Namespace DataAccess.Test
 
             'Check the package out
             state.IsCheckedOut = True
+            state.User = Manager.BrateNoUser
+            state.Workstation = Environment.MachineName
             ' A checkout lasts only ten seconds, after which CanAccess counts it as expired.
             state.Expiration = DateTime.Now.AddSeconds(10)
 
@@ -74,12 +76,12 @@ Namespace DataAccess.Test
         End Function
 
         ''' <summary>
-        ''' True only when a state exists, has not expired, and belongs to another user or another
-        ''' workstation. IsCheckedOut is not consulted.
+        ''' True only when a state exists, is checked out, has not expired, and belongs to another
+        ''' user or another workstation.
         ''' </summary>
         Private Function isPackageCheckedOut(ByVal request As IRequestPackage) As Boolean
             Dim state As ICheckoutState(Of IRequestPackage) = getCheckOutState(request)
-            If state Is Nothing Then Return False
+            If state Is Nothing OrElse Not state.IsCheckedOut Then Return False
 
             'if the checkout state has expired, the package should be automatically checked back in
             If isCheckoutExpired(state) Then
@@ -98,6 +100,7 @@ Namespace DataAccess.Test
         End Function
 
         Private Function getCheckOutState(ByVal request As IRequestPackage) As ICheckoutState(Of IRequestPackage)
+            If staticData Is Nothing Then staticData = testData()
             Return (From states In staticData.AsQueryable Where states.Item.ePackageId = request.ePackageId Select states).FirstOrDefault
         End Function
 

@@ -51,12 +51,11 @@ Namespace DataAccess.Test
                 Return New Status With {.Description = StatusType.Accepted}
             End If
 
-            ' The fixed seed gives every call the same sequence, so rand has the same value on
-            ' every call.
-            Dim r As New Random(0)
+            ' Seeded from the clock, so calls give different statuses.
+            Dim r As New Random()
 
-            ' Next(0, 3) returns 0, 1 or 2, so only the first three list entries can be chosen.
-            Dim rand As Integer = r.Next(0, 3)
+            ' Next(0, 4) returns 0 to 3, so any of the four list entries can be chosen.
+            Dim rand As Integer = r.Next(0, 4)
 
             Dim statusList As New List(Of IStatus)
 

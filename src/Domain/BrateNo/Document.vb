@@ -88,7 +88,7 @@ Public Class Document
         Return _images
     End Get
     Set(ByVal value As IEnumerable(Of Contracts.IDocumentImage))
-        _images = value
+        _images = value?.ToList()
             NotifyPropertyChanged("Images")
     End Set
     End Property
@@ -139,6 +139,7 @@ Public Class Document
         End Get
         Set(value As String)
             _receiptNumber = value
+            NotifyPropertyChanged("ReceiptNumber")
         End Set
     End Property
 
@@ -163,14 +164,13 @@ Public Class Document
         If Not _recordedDate.HasValue Then
             Return Nothing
         End If
-        ' A read rewrites the stored field, so reading is not free of side effects. A later option
-        ' change alters the stored value on the next read.
+        ' A read formats the stored value by the current option and leaves the stored value as it
+        ' was set, so switching the option back shows the seconds again.
         If Repository.Options.GetValueFromOptions("use_long_time_format") = "yes" Then
-            Me._recordedDate = CDate(_recordedDate.Value.ToShortDateString & " " & _recordedDate.Value.ToLongTimeString)
+            Return CDate(_recordedDate.Value.ToShortDateString & " " & _recordedDate.Value.ToLongTimeString)
         Else
-            Me._recordedDate = CDate(_recordedDate.Value.ToShortDateString & " " & _recordedDate.Value.ToShortTimeString)
+            Return CDate(_recordedDate.Value.ToShortDateString & " " & _recordedDate.Value.ToShortTimeString)
         End If
-        Return _recordedDate
     End Get
     Set(ByVal value As Nullable(Of Date))
         ' Nothing is stored as is, without consulting options.
@@ -193,7 +193,7 @@ Public Class Document
         Return _transactions
     End Get
     Set(ByVal value As IEnumerable(Of IFee))
-        _transactions = value
+        _transactions = value?.ToList()
             NotifyPropertyChanged("TransactionFees")
     End Set
     End Property

@@ -17,7 +17,7 @@ Public Class DocumentRecordingMerger
         Repository.Endorsements.CreateEndorsementsForPackage(package, documents)
         For Each erecDoc As IERecordDocument In package.Package.Documents
             ' Matched on sequence. This is Nothing when no document has that sequence, and then
-            ' only a stored package image can supply the pages.
+            ' only a stored package image can supply the pages; without one the document is skipped.
             Dim mergingDoc As IDocument = documents.Find(Function(d) d.DocumentSequence = erecDoc.Sequence)
             For Each embeddedDoc As IEmbeddedDocument In erecDoc.EmbeddedFile.DocumentImages
                 If embeddedDoc.DocumentType = EmbeddedDocumentType.Primary Then
@@ -50,7 +50,7 @@ Public Class DocumentRecordingMerger
                 Return New BinaryTiffConverter(image.Image)
             End If
         End If
-        Return createBrateNoImageConverter(document.Images)
+        Return createBrateNoImageConverter(If(document Is Nothing, New List(Of IDocumentImage), document.Images))
     End Function
 
     Private Function createBrateNoImageConverter(ByVal images As List(Of IDocumentImage)) As ITiffConverter

@@ -5,7 +5,7 @@ Imports ERecordingModule.DataAccess
 
 Namespace Common.Domain.BrateNo
   ''' <summary>
-  ''' Every setter raises PropertyChanged except ReceiptNumber.
+  ''' Every setter raises PropertyChanged.
   ''' </summary>
   Public Class Document : Implements IDocument, INotifyPropertyChanged
 
@@ -95,9 +95,8 @@ Namespace Common.Domain.BrateNo
         Return _images
       End Get
       Set(ByVal value As IEnumerable(Of IDocumentImage))
-        ' The value must be a List(Of IDocumentImage). Any other IEnumerable throws
-        ' InvalidCastException.
-        _images = DirectCast(value, List(Of IDocumentImage))
+        ' Any sequence is copied into the list, so an array or a query result is accepted.
+        _images = value?.ToList()
         _NotifyPropertyChanged("Images")
       End Set
     End Property
@@ -151,24 +150,22 @@ Namespace Common.Domain.BrateNo
     Public Property RecordedDate As Date? Implements IDocument.RecordedDate
       Get
 
-        ' The option is read on every get, and the stored value is rewritten each time, so the
-        ' result follows the current option rather than the one in force when the date was set.
+        ' The option is read on every get, so the result follows the current option rather than
+        ' the one in force when the date was set. The stored value is left as it was set.
         If Not _recordedDate.HasValue Then Return Nothing
 
         ' The value is round-tripped through current-culture strings. The long format keeps
-        ' seconds, while the short format drops them, so 14:05:37 becomes 14:05 on a typical
+        ' seconds, while the short format drops them, so 14:05:37 reads as 14:05 on a typical
         ' culture.
         If Repository.Options.GetValueFromOptions("use_long_time_format") = "yes" Then
-          _recordedDate = CDate(_recordedDate.Value.ToShortDateString _
+          Return CDate(_recordedDate.Value.ToShortDateString _
                                 & " " _
                                 & _recordedDate.Value.ToLongTimeString)
         Else
-          _recordedDate = CDate(_recordedDate.Value.ToShortDateString _
+          Return CDate(_recordedDate.Value.ToShortDateString _
                                 & " " _
                                 & _recordedDate.Value.ToShortTimeString)
         End If
-
-        Return _recordedDate
       End Get
       Set(ByVal value As Date?)
 
@@ -199,8 +196,8 @@ Namespace Common.Domain.BrateNo
         Return _transactions
       End Get
       Set(ByVal value As IEnumerable(Of IFee))
-        ' Same rule as Images: the value must be a List(Of IFee) or the cast throws.
-        _transactions = DirectCast(value, List(Of IFee))
+        ' Same rule as Images: any sequence is copied into the list.
+        _transactions = value?.ToList()
         _NotifyPropertyChanged("TransactionFees")
       End Set
     End Property
@@ -229,8 +226,8 @@ Namespace Common.Domain.BrateNo
         Return _ReceiptNumber
       End Get
       Set(value As String)
-        ' This setter does not raise PropertyChanged, so bound views won't see the change.
         _ReceiptNumber = value
+        _NotifyPropertyChanged("ReceiptNumber")
       End Set
     End Property
 

@@ -72,7 +72,7 @@ Namespace Common.Workflow.Instances
             ' trace.
             If errorFound.InnerException IsNot Nothing Then inner = ";  " & errorFound.InnerException.ToString
             Dim document = DataAccess.Repository.GetContext
-            Dim errorHistory As New ePackageHistory With {.DateTime = Now, .Details = errorFound.Message & " (" & errorFound.Message & inner & ")", .ePackageID = ePackageId, .StatusID = 5, .UserID = Manager.BrateNoUser.UserID, .Title = "Error", .Workstation = Environment.MachineName}
+            Dim errorHistory As New ePackageHistory With {.DateTime = Now, .Details = errorFound.Message & " (" & errorFound.StackTrace & inner & ")", .ePackageID = ePackageId, .StatusID = 5, .UserID = Manager.BrateNoUser.UserID, .Title = "Error", .Workstation = Environment.MachineName}
 
             document.AddToePackageHistory(errorHistory)
             ' The history entry is saved immediately, so it is stored even though this step then
