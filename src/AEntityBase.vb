@@ -10,7 +10,6 @@ Public MustInherit Class AEntityBase
     Private _isValidated As Boolean = False
     Private _isValid As Boolean = False
     Private _validityErrors As New List(Of String)
-    Private _hasBeenValidated As Boolean = False
 
     Public MustOverride Function Validate() As Boolean Implements IEntityBase.Validate
 
@@ -21,25 +20,8 @@ Public MustInherit Class AEntityBase
             _validityErrors.Clear()
             Dim currentValid As Boolean = Me.Validate()
             Dim childrenValid As Boolean = Me.checkChildrensValidity()
-            _hasBeenValidated = True
             _isValid = currentValid And childrenValid
             Return _isValid
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The last result of IsValid without running Validate again; False until IsValid has been read
-    ''' once.
-    ''' </summary>
-    Friend ReadOnly Property CurrentValidState() As Boolean
-        Get
-            Return _isValid
-        End Get
-    End Property
-
-    Friend ReadOnly Property HasBeenValidated() As Boolean
-        Get
-            Return _hasBeenValidated
         End Get
     End Property
 

@@ -30,7 +30,6 @@ Public MustInherit Class AEntityBase
     Private _isValidated As Boolean = False
     Private _isValid As Boolean = False
     Private _validityErrors As New List(Of String)
-    Private _hasBeenValidated As Boolean = False
 
 #End Region
 
@@ -44,8 +43,6 @@ Public MustInherit Class AEntityBase
             Dim isSelfValid As Boolean = Validate()
             Dim areChildrenValid = checkChildrensValidity()
 
-            _hasBeenValidated = True
-
             ' Both results are computed before they are combined, so children are checked even
             ' when Validate fails.
             _isValid = isSelfValid And areChildrenValid
@@ -54,22 +51,6 @@ Public MustInherit Class AEntityBase
 
         End Get
 
-    End Property
-
-    ''' <summary>
-    ''' Holds the last IsValid result without running validation again. It is False until IsValid
-    ''' has been read.
-    ''' </summary>
-    Friend ReadOnly Property CurrentValidState As Boolean
-        Get
-            Return _isValid
-        End Get
-    End Property
-
-    Friend ReadOnly Property HasBeenValidated As Boolean
-        Get
-            Return _hasBeenValidated
-        End Get
     End Property
 
     ''' <summary>

@@ -19,8 +19,6 @@ Namespace Common.Domain
 
     Private ReadOnly _validityErrors As New List(Of String)
 
-    Private _hasBeenValidated As Boolean = False
-
     ''' <summary>
     ''' Each read reruns Validate and the child scan. Nothing is cached here.
     ''' </summary>
@@ -31,24 +29,9 @@ Namespace Common.Domain
         Dim m_IsValidFromMe = Validate()       'Self Validation
         Dim m_IsValidFromChildren = _CheckChildrensValidity()       'Children Validation
 
-        _hasBeenValidated = True
         ' Both checks have already run, so And costs nothing extra over AndAlso here.
         _isValid = m_IsValidFromMe And m_IsValidFromChildren
         Return _isValid
-      End Get
-    End Property
-
-    'Added for validation
-    Friend ReadOnly Property CurrentValidState As Boolean
-      Get
-        Return _isValid
-      End Get
-    End Property
-
-    'Added for validation
-    Friend ReadOnly Property HasBeenValidated As Boolean
-      Get
-        Return _hasBeenValidated
       End Get
     End Property
 
