@@ -112,15 +112,12 @@ Public MustInherit Class AEntityBase
 
                 ElseIf interfaceType IsNot Nothing AndAlso prop.GetValue(Me, Nothing) IsNot Nothing Then 'is an entity base class
                     Dim instantiatedObject As Object = prop.GetValue(Me, Nothing)
-                    ' A child left as Nothing is skipped. The child's runtime type needs a public
-                    ' parameterless constructor.
-                    Dim childObj As Object = Activator.CreateInstance(instantiatedObject.GetType)
-
-                    Dim isAssignableFromEntityBase As Boolean = childObj.GetType.IsSubclassOf(GetType(AEntityBase))
+                    ' A child left as Nothing is skipped.
+                    Dim isAssignableFromEntityBase As Boolean = instantiatedObject.GetType.IsSubclassOf(GetType(AEntityBase))
 
                     If isAssignableFromEntityBase Then
 
-                        Dim objectAsEntityBase As AEntityBase = CType(prop.GetValue(Me, Nothing), AEntityBase)
+                        Dim objectAsEntityBase As AEntityBase = CType(instantiatedObject, AEntityBase)
                         Dim childIsValid As Boolean = checkValidityAndAddErrors(objectAsEntityBase)
 
                         ' Once any child is invalid the result stays False, and later valid
@@ -197,8 +194,6 @@ Public MustInherit Class AEntityBase
 
     Private Function validateListTypes(ByVal prop As PropertyInfo, ByVal list As IEnumerable) As Boolean
 
-        Dim PropertyListGenericType As Type = prop.PropertyType
-
         Dim listIsValid As Boolean = True
         ' A list that was never filled (Nothing) holds no invalid item.
         If list Is Nothing Then Return listIsValid
@@ -224,9 +219,7 @@ Public MustInherit Class AEntityBase
     ''' validation counts, and its current errors are copied.
     ''' </summary>
     Private Function checkValidityAndAddErrors(ByVal baseClass As AEntityBase) As Boolean
-        Dim baseIsValid As Boolean = False
-
-        baseIsValid = baseClass.IsValid
+        Dim baseIsValid As Boolean = baseClass.IsValid
         _validityErrors.AddRange(baseClass.ValidityErrors)
 
         Return baseIsValid

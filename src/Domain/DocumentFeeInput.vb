@@ -16,8 +16,7 @@ Public Class DocumentFeeInput : Inherits AEntityBase
 #End Region
 
     Public Overrides Function Validate() As Boolean Implements IDocumentFeeInput.Validate
-        Dim ret = True
-        Return ret
+        Return True
     End Function
 
 #Region "Properties"

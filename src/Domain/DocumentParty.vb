@@ -116,10 +116,10 @@ Public Class DocumentParty
         ' Format and casing are read from options once per instance, so existing parties keep the
         ' values they were built with.
         _fullNameFormat = Utilities.Repository.Options.Value(Keys.Formatting.eRecordingNameFormat)
-        Dim _nameCasing As String = Utilities.Repository.Options.Value(Keys.Formatting.eRecordingNameCasing)
+        Dim nameCasing As String = Utilities.Repository.Options.Value(Keys.Formatting.eRecordingNameCasing)
         ' The comparison is exact: only "yes" uppercases. "Yes" or a missing option leaves names
         ' as entered, and this overwrites the True default below.
-        Me._shouldUpperCase = _nameCasing = "yes"
+        Me._shouldUpperCase = nameCasing = "yes"
     End Sub
 #End Region
 

@@ -10,7 +10,7 @@ Namespace Domain
         Private _code As String = String.Empty
         Private _consideration As Decimal?
         Private _mortgageAmount As Decimal?
-        Private _instrumentType As String = String.Empty
+        Private _instrumentCode As String = String.Empty
         Private _grantees As List(Of Domain.IDocumentParty) = New List(Of Domain.IDocumentParty)
         Private _grantors As List(Of Domain.IDocumentParty) = New List(Of Domain.IDocumentParty)
         Private _id As Integer = 0
@@ -73,10 +73,10 @@ Namespace Domain
 
         Public Property InstrumentCode() As String Implements Domain.IERecordDocument.InstrumentCode
             Get
-                Return Me._instrumentType
+                Return Me._instrumentCode
             End Get
             Set(value As String)
-                Me._instrumentType = value
+                Me._instrumentCode = value
             End Set
         End Property
 
@@ -145,7 +145,7 @@ Namespace Domain
 
         Public Property RelatedDocuments() As System.Collections.Generic.IEnumerable(Of Domain.IRelatedDocument) Implements Domain.IERecordDocument.RelatedDocuments
             Get
-                Return DirectCast(Me._relatedDocuments, System.Collections.Generic.IEnumerable(Of Domain.IRelatedDocument))
+                Return Me._relatedDocuments
             End Get
             Set(value As System.Collections.Generic.IEnumerable(Of Domain.IRelatedDocument))
                 ' Any sequence is copied into the list, so an array or a LINQ query is accepted.
@@ -276,7 +276,7 @@ Namespace Domain
             Get
                 ' Looked up from the instrument code on every read and never cached, so changing
                 ' InstrumentCode changes the amount.
-                Return Repository.Taxes.GetPublicTaxAmount(Me._instrumentType)
+                Return Repository.Taxes.GetPublicTaxAmount(Me._instrumentCode)
             End Get
         End Property
 

@@ -15,9 +15,9 @@ Namespace Domain
         Private _package As Domain.IPackage
         Private _dateTimeOf As Nullable(Of Date)
         Private _internalAcctId As Integer = 0
-        Private _statusType As Domain.IStatus
+        Private _status As Domain.IStatus
         Private _originalXml As String = String.Empty
-        Private _isProcessed As Boolean = False
+        Private _isRehydrated As Boolean = False
         Private _ePackageId As Integer = 0
         Private _xmlFileName As String = String.Empty
         Private _xmlRelativePath As String = String.Empty
@@ -120,27 +120,24 @@ Namespace Domain
 
         Public Property Status() As Domain.IStatus Implements Domain.IRequestPackage.Status
             Get
-                If Me._statusType Is Nothing Then
+                If Me._status Is Nothing Then
                     ' Created on first read so that Validate and AddDocumentRejection can always
                     ' reach Status.Errors.
-                    Me._statusType = New Domain.Status
+                    Me._status = New Domain.Status
                 End If
-                Return Me._statusType
+                Return Me._status
             End Get
             Set(value As Domain.IStatus)
-                Me._statusType = value
+                Me._status = value
             End Set
         End Property
 
-        ''' <summary>
-        ''' Backed by _isProcessed; IsRehydrated and that field are the same flag.
-        ''' </summary>
         Public Property IsRehydrated() As Boolean Implements Domain.IRequestPackage.IsRehydrated
             Get
-                Return Me._isProcessed
+                Return Me._isRehydrated
             End Get
             Set(value As Boolean)
-                Me._isProcessed = value
+                Me._isRehydrated = value
             End Set
         End Property
 

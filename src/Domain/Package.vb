@@ -1,5 +1,4 @@
 Imports ERecordingModule.TypeDefinition
-Imports ExpEval
 
 Namespace Domain
     ''' <summary>

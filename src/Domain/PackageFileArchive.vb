@@ -13,7 +13,6 @@ Public Class PackageFileArchive
     Private _absolutePath As String = String.Empty
     Private _relativePath As String = String.Empty
     Private _originalXML As String = String.Empty
-    Private _existingPath As String = String.Empty
 
     Public ReadOnly Property FileName As String Implements Utilities.Contracts.IFileHandler(Of String).FileName
         Get
@@ -43,14 +42,11 @@ Public Class PackageFileArchive
         Dim result As Boolean = True
 
         If Not String.IsNullOrEmpty(Me._originalXML) Then
-            Using stream As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(Me._originalXML))
-                Try
-                    Dim data As Byte() = stream.ToArray()
-                    IO.File.WriteAllBytes(Me._absolutePath, data)
-                Catch ex As Exception
-                    result = False
-                End Try
-            End Using
+            Try
+                IO.File.WriteAllBytes(Me._absolutePath, System.Text.Encoding.UTF8.GetBytes(Me._originalXML))
+            Catch ex As Exception
+                result = False
+            End Try
         Else
             result = False
         End If
@@ -72,7 +68,6 @@ Public Class PackageFileArchive
                   reader As Xml.XmlReader = Xml.XmlReader.Create(fileStream)
 
                 result = System.Xml.Linq.XElement.Load(reader).ToString()
-                fileStream.Close()
 
             End Using
 
@@ -115,7 +110,7 @@ Public Class PackageFileArchive
 
         If processType = FileProcessType.OverturnStatus Then
 
-            If package.StatusID = 4 Then
+            If package.StatusID = TypeDefinition.StatusType.Rejected Then
 
                 Dim fileName As String,
                     resourcePath As String,
@@ -162,20 +157,20 @@ Public Class PackageFileArchive
     Private Shared Function CreateResourcePath(statusType As TypeDefinition.StatusType) As String
 
         Dim resourcePath As String = Repository.Options.GetValueFromOptions(Of String)("resource_path")
-        Dim stringBuilder As String = String.Empty
+        Dim statusFolder As String = String.Empty
 
         Select Case statusType
             Case TypeDefinition.StatusType.Accepted
-                stringBuilder = "\eRecording\Accepted"
+                statusFolder = "\eRecording\Accepted"
             Case TypeDefinition.StatusType.Rejected
-                stringBuilder = "\eRecording\Rejected"
+                statusFolder = "\eRecording\Rejected"
             Case TypeDefinition.StatusType.Received
-                stringBuilder = "\eRecording\Received"
+                statusFolder = "\eRecording\Received"
             Case Else
                 Throw New InvalidOperationException($"The status type of {statusType.ToString} does not have a defined file path for storage.")
         End Select
 
-        Return $"{resourcePath}{stringBuilder}"
+        Return $"{resourcePath}{statusFolder}"
 
     End Function
 

@@ -101,13 +101,11 @@ Namespace Common.Domain
 
           ElseIf (Not interfaceImplemented Is Nothing) AndAlso propInfo.GetValue(Me, Nothing) IsNot Nothing Then
             Dim obj As Object = propInfo.GetValue(Me, Nothing)
-            ' A property left as Nothing is skipped. The value's runtime type needs a public
-            ' parameterless constructor.
-            Dim instance = Activator.CreateInstance(obj.GetType())
-            Dim isSubclass As Boolean = instance.GetType().IsSubclassOf(GetType(AEntityBase))
+            ' A property left as Nothing is skipped.
+            Dim isSubclass As Boolean = obj.GetType().IsSubclassOf(GetType(AEntityBase))
 
             If (isSubclass) Then
-              Dim baseClass As AEntityBase = propInfo.GetValue(Me, Nothing)
+              Dim baseClass As AEntityBase = obj
               Dim isValid = _CheckValidityAndAddErrors(baseClass)
 
               If (m_CurrentAggregatedValidity.HasTrueValue() AndAlso Not isValid) Then

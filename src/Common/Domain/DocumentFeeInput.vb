@@ -39,9 +39,7 @@ Namespace Common.Domain
     End Property
 
     Public Overrides Function Validate() As Boolean
-      Dim isValid As Boolean = True
-
-      Return isValid
+      Return True
     End Function
 
 

@@ -48,18 +48,15 @@ Namespace Common.Domain
         ''' </summary>
         Private _taxes As DocumentTaxes = New DocumentTaxes
 
-        ''' <summary>
-        ''' Backed by the field named _instrumentType, which PublicTrustTaxAmount also reads.
-        ''' </summary>
         Public Property InstrumentCode() As String Implements Interfaces.IERecordDocument.InstrumentCode
             Get
-                Return _instrumentType
+                Return _instrumentCode
             End Get
             Set(ByVal value As String)
-                _instrumentType = value
+                _instrumentCode = value
             End Set
         End Property
-        Private _instrumentType As String = String.Empty
+        Private _instrumentCode As String = String.Empty
 
         Public Property Grantees() As List(Of Interfaces.IDocumentParty) Implements Interfaces.IERecordDocument.Grantees
             Get
@@ -228,7 +225,7 @@ Namespace Common.Domain
             Get
                 ' Looked up by instrument code on every read and never cached here, so it follows
                 ' changes to InstrumentCode.
-                Return DataAccess.Repository.Taxes.GetPublicTaxAmount(_instrumentType)
+                Return DataAccess.Repository.Taxes.GetPublicTaxAmount(_instrumentCode)
             End Get
         End Property
 

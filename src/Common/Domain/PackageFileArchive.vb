@@ -24,7 +24,6 @@ Namespace Common.Domain
         Private _absolutePath As String = String.Empty
         Private _relativePath As String = String.Empty
         Private _originalXML As String = String.Empty
-        Private _existingPath As String = String.Empty
 #End Region
 
 #Region " Properties "
@@ -57,15 +56,12 @@ Namespace Common.Domain
             Dim result = True
 
             If String.IsNullOrEmpty(_originalXML) = False Then
-                Using memoryStream = New MemoryStream(Encoding.UTF8.GetBytes(_originalXML))
-                    Try
-                        Dim bytes = memoryStream.ToArray
-                        ' Overwrites any file already at this path.
-                        File.WriteAllBytes(_absolutePath, bytes)
-                    Catch ex As Exception
-                        result = False
-                    End Try
-                End Using
+                Try
+                    ' Overwrites any file already at this path.
+                    File.WriteAllBytes(_absolutePath, Encoding.UTF8.GetBytes(_originalXML))
+                Catch ex As Exception
+                    result = False
+                End Try
             Else
                 result = False
             End If
@@ -82,7 +78,6 @@ Namespace Common.Domain
                         ' The text is re-serialized through XElement, so it comes back indented
                         ' and without an XML declaration, not byte-for-byte as stored.
                         result = XElement.Load(xmlReader).ToString
-                        fileStream.Close()
                     End Using
                 End Using
                 If String.IsNullOrEmpty(result) Then Throw New FileNotFoundException("The original xml file for the package could not be retrieved.")
@@ -153,13 +148,13 @@ Namespace Common.Domain
 
                     'Get the resource directories from options table.
                     Dim resourcePath = CreateResourcePath(StatusType.Accepted)
-                    Dim resourcePath2 = CreateResourcePath(StatusType.Rejected)
+                    Dim rejectedResourcePath = CreateResourcePath(StatusType.Rejected)
 
                     'Create the absolute path.
                     Dim absolutePath = CombinePathsToAbsolutePath(resourcePath, package.XMLRelativePath, fileName)
 
                     'Create new path for move.
-                    Dim newPath = resourcePath2 & "\" & package.XMLRelativePath
+                    Dim newPath = rejectedResourcePath & "\" & package.XMLRelativePath
 
                     ' A missing source file is ignored silently. File.Move throws if the target
                     ' file already exists.

@@ -43,11 +43,10 @@ Public Class DocumentRecordingMerger
         ' A stored primary image with the same sequence is preferred over the document's page
         ' files.
         If _embeddedImages.Count > 0 Then
-            Dim ei As IEmbeddedDocument = _embeddedImages.Find(Function(img) img.DocumentSequence = embeddedImage.DocumentSequence AndAlso
+            Dim storedImage As IEmbeddedDocument = _embeddedImages.Find(Function(img) img.DocumentSequence = embeddedImage.DocumentSequence AndAlso
                                      img.DocumentType = EmbeddedDocumentType.Primary)
-            If Not ei Is Nothing Then
-                Dim image As IEmbeddedDocument = ei
-                Return New BinaryTiffConverter(image.Image)
+            If Not storedImage Is Nothing Then
+                Return New BinaryTiffConverter(storedImage.Image)
             End If
         End If
         Return createBrateNoImageConverter(If(document Is Nothing, New List(Of IDocumentImage), document.Images))
@@ -59,7 +58,7 @@ Public Class DocumentRecordingMerger
         ' 2, 3. Gaps are skipped, and for a duplicated number only the first match is used. Max on
         ' an empty list would throw, which this branch avoids.
         If images.Count > 1 Then
-            Dim maxPage As Integer = images.AsQueryable.Select(Function(highPage) highPage.PageNumber).Max
+            Dim maxPage As Integer = images.Select(Function(highPage) highPage.PageNumber).Max
             For page = 1 To maxPage
                 Dim documentImage As IDocumentImage = images.Find(Function(img) img.PageNumber = page)
                 If Not documentImage Is Nothing Then

@@ -78,7 +78,7 @@ Namespace Common.Domain.BrateNo
             Dim endPage As Integer
 
             If images.Count > 1 Then
-                endPage = (From image In images.AsQueryable() Select image.PageNumber).Max
+                endPage = (From image In images Select image.PageNumber).Max
 
                 For pageNumber As Integer = 1 To endPage
                     Dim tmpPageNumber As Integer = pageNumber
