@@ -57,18 +57,18 @@ Public MustInherit Class AImageProvider
     Public Function FindBy(key As Object) As Byte() Implements IRepository(Of Byte()).FindBy
 
         ' check to make certain the key is a vaild key
-        Dim tmpInt As Integer
+        Dim imageId As Integer
         Dim result As Boolean
         ' With Option Strict Off the key is converted to a string before parsing, so both 42 and
         ' "42" find image 42. Nothing or "abc" fail the parse and return Nothing without querying
         ' the database.
-        result = Integer.TryParse(key, tmpInt)
+        result = Integer.TryParse(key, imageId)
         If result Then
 
             Dim context As brateno_eRecordingEntities = Repository.GetContext()
             ' Only the Image column is projected. FirstOrDefault yields Nothing when no row has
             ' this ID, which the check below turns into a Nothing return instead of an exception.
-            Dim queryImage = (From imageData In context.ePackageImages Where imageData.ID = tmpInt Select imageData.Image).FirstOrDefault()
+            Dim queryImage = (From imageData In context.ePackageImages Where imageData.ID = imageId Select imageData.Image).FirstOrDefault()
             result = queryImage IsNot Nothing
             If result Then
                 Return queryImage

@@ -41,10 +41,10 @@ Namespace DataAccess.Entity
 				Dim instrType As Instruments = matchedInstrEntries.FirstOrDefault()
 
 				If instrType IsNot Nothing Then
-					Dim c As String = instrType.Code
+					Dim foundCode As String = instrType.Code
 					' Repeats the code match in memory after the database filter; an entry with an
 					' empty code is never returned.
-					If Not String.IsNullOrEmpty(c) AndAlso c = code Then
+					If Not String.IsNullOrEmpty(foundCode) AndAlso foundCode = code Then
 						' Only Id, Code and Name are filled here, unlike GetInstrumentTypes.
 						Return New InstrumentType() With { _
 								.Id = instrType.InstrumentID, _

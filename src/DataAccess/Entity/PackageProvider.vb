@@ -15,13 +15,13 @@ Namespace DataAccess.Entity
 
             Using db = Repository.GetContext()
 
-                Dim doc = (From pack In db.ePackage
+                Dim existing = (From pack In db.ePackage
                            Join v In db.eVendors On pack.eVendorID Equals v.eVendorID
                            Where pack.PackageNumber = packageNumber And v.VendorCode = vendorCode
                            Select pack).FirstOrDefault()
 
                 ' Returning inside the Using block still disposes the context.
-                If doc IsNot Nothing Then
+                If existing IsNot Nothing Then
                     Return False
                 End If
             End Using

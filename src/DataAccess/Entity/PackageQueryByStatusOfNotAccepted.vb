@@ -19,9 +19,9 @@ Namespace DataAccess.Entity
         Public Overrides Function Query(ByVal dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
             Dim baseQuery As System.Linq.IQueryable(Of PackageQueryRepository) = MyBase.Query(dbContext)
 
-            ' Keeps only packages whose status ID is neither 2 nor 4, on top of any filtering the
+            ' Keeps only packages that are neither Accepted nor Rejected, on top of any filtering the
             ' wrapped query component already applies.
-            Return baseQuery.Where(Function(data As PackageQueryRepository) data.Status.StatusID <> 2 And data.Status.StatusID <> 4)
+            Return baseQuery.Where(Function(data As PackageQueryRepository) data.Status.StatusID <> TypeDefinition.StatusType.Accepted And data.Status.StatusID <> TypeDefinition.StatusType.Rejected)
 
         End Function
 

@@ -29,23 +29,23 @@ Namespace DataAccess.Entity
         Public Overrides Function Query(dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
             Select Case _filter.FilterType
                 Case PackageFilterType.AcceptedOnly
-                    Return MyBase.Query(dbContext).Where(Function(data) data.Status.StatusID = 2)
+                    Return MyBase.Query(dbContext).Where(Function(data) data.Status.StatusID = StatusType.Accepted)
                 Case PackageFilterType.PendingOnly
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1)
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Received)
                 Case PackageFilterType.RejectedOnly
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 4)
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Rejected)
                 Case PackageFilterType.AcceptedWithinRange
                     ' Both date bounds are inclusive. BeginRange and EndRange must hold values
                     ' when the query runs. Packages with no received date never match.
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 2 _
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Accepted _
                         And r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                         And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
                 Case PackageFilterType.PendingWithinRange
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1 _
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Received _
                        And r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
                 Case PackageFilterType.RejectedWithinRange
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 4 _
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Rejected _
                        And r.Package.DateTimeReceived.Value <= _filter.EndRange _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
                 Case PackageFilterType.RangeOnly
@@ -53,10 +53,10 @@ Namespace DataAccess.Entity
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?))
                 Case PackageFilterType.PendingInQueue
                     ' Only packages whose workflow task matches the filter's queue are kept.
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1 _
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Received _
                        And r.Package.WorkflowTaskID = _filter.QueueId)
                 Case PackageFilterType.PendingWithinRangeInQueue
-                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = 1 _
+                    Return MyBase.Query(dbContext).Where(Function(r) r.Status.StatusID = StatusType.Received _
                        And r.Package.DateTimeReceived.Value <= _filter.EndRange.Value _
                        And r.Package.DateTimeReceived >= CType(_filter.BeginRange.Value, DateTime?) _
                        And r.Package.WorkflowTaskID = _filter.QueueId)

@@ -99,8 +99,7 @@ Public Class PackageProvider
     Protected Function InsertPackage(ByVal package As IRequestPackage) As Integer
         ' SCOPE_IDENTITY returns the identity created in this scope, so rows inserted by triggers
         ' in other tables do not change the returned id.
-        Dim id As Integer = Insert(Of Integer)("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber, SubmitterName, DateTimeReceived, XMLRelativePath, XMLFileName) VALUES (@eVendorID,@StatusID,@PackageNumber,@SubmitterName, @DateTimeReceived,@XMLRelativePath,@XMLFileName) SELECT SCOPE_IDENTITY()", getPackageParameters(package))
-        Return id
+        Return Insert(Of Integer)("INSERT INTO ePackage (eVendorID, StatusID, PackageNumber, SubmitterName, DateTimeReceived, XMLRelativePath, XMLFileName) VALUES (@eVendorID,@StatusID,@PackageNumber,@SubmitterName, @DateTimeReceived,@XMLRelativePath,@XMLFileName) SELECT SCOPE_IDENTITY()", getPackageParameters(package))
     End Function
 
     ''' <summary>

@@ -4,8 +4,7 @@ Namespace DataAccess.Sql
 
         Friend Function AddVendor(ByVal newVendor As IVendor) As Integer
 
-            Dim newId = Me.Insert(Of Integer)(InsertString, getVendorParameters(newVendor))
-            Return newId
+            Return Me.Insert(Of Integer)(InsertString, getVendorParameters(newVendor))
 
         End Function
 
