@@ -67,7 +67,7 @@ Public Class ERecordingStateController
     ''' </summary>
     Friend Sub RaiseCreateReceiptEvent(args As ReceiptEventArgs)
         If CreateReceiptCallback IsNot Nothing Then
-            Dim success As Boolean = CreateReceiptCallback(args)
+            CreateReceiptCallback(args)
         End If
     End Sub
 

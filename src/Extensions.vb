@@ -158,20 +158,15 @@ Public Module Extensions
             xmlString = "<DUMMY_XML>This xml is from the Exstensions object because there was no initial XML</DUMMY_XML>"
         End If
 
-        Try
-            Using stream As New MemoryStream(System.Text.Encoding.UTF8.GetBytes(xmlString))
-                Dim reader As XmlReader = XmlReader.Create(stream)
-                Dim doc As XDocument = XDocument.Load(reader)
-                reader.Close()
+        Using stream As New MemoryStream(System.Text.Encoding.UTF8.GetBytes(xmlString))
+            Dim reader As XmlReader = XmlReader.Create(stream)
+            Dim doc As XDocument = XDocument.Load(reader)
+            reader.Close()
 
-                ' Returns the root element. The document is fully loaded before this point, so
-                ' closing the reader does not affect it. Malformed XML throws an XmlException,
-                ' which is rethrown unchanged.
-                Return doc.Elements
-            End Using
-        Catch
-            Throw
-        End Try
+            ' Returns the root element. The document is fully loaded before this point, so
+            ' closing the reader does not affect it. Malformed XML throws an XmlException.
+            Return doc.Elements
+        End Using
     End Function
 
     <Runtime.CompilerServices.Extension()> _

@@ -61,19 +61,18 @@ Public Class Repository
     Friend Shared Function GetContext() As brateno_eRecordingEntities
         ' Entity Framework needs an EntityClient string that wraps the SQL Server string with the
         ' provider name and the model metadata.
-        Dim sqlBuilder As New System.Data.EntityClient.EntityConnectionStringBuilder
-        sqlBuilder.Provider = "System.Data.SqlClient"
-        sqlBuilder.ProviderConnectionString = ConnectionInfo
+        Dim connectionBuilder As New System.Data.EntityClient.EntityConnectionStringBuilder
+        connectionBuilder.Provider = "System.Data.SqlClient"
+        connectionBuilder.ProviderConnectionString = ConnectionInfo
 
         ' The model files are embedded resources of this assembly, addressed by its full name.
         ' Renaming the model or its resource path breaks this string.
-        Dim executingAssembly = System.Reflection.Assembly.GetExecutingAssembly.FullName
-        sqlBuilder.Metadata = String.Format("res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.csdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.ssdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.msl", executingAssembly)
+        Dim assemblyName = System.Reflection.Assembly.GetExecutingAssembly.FullName
+        connectionBuilder.Metadata = String.Format("res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.csdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.ssdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.msl", assemblyName)
 
         ' Each call builds a new context and keeps no reference to it, so the caller must dispose
         ' it.
-        Dim dataContext = New brateno_eRecordingEntities(sqlBuilder.ToString)
-        Return dataContext
+        Return New brateno_eRecordingEntities(connectionBuilder.ToString)
     End Function
 
 

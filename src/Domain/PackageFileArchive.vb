@@ -156,7 +156,7 @@ Public Class PackageFileArchive
     ''' </summary>
     Private Shared Function CreateResourcePath(statusType As TypeDefinition.StatusType) As String
 
-        Dim resourcePath As String = Repository.Options.GetValueFromOptions(Of String)("resource_path")
+        Dim resourcePath As String = Repository.Options.GetValueFromOptions(Of String)(Keys.BrateNoResourcePath)
         Dim statusFolder As String = String.Empty
 
         Select Case statusType

@@ -34,8 +34,8 @@ Namespace Workflow
                 If _requestPackage.Status.Description = TypeDefinition.StatusType.Received Then
                     ' These literals equal Keys.eRecordingCashDrawer and Keys.eRecordingDepartment
                     ' and must be kept in step with them.
-                    Dim cashDrawer As Integer = Repository.Options.GetValueFromOptions(Of Integer)("erecording_cash_drawer")
-                    Dim department As Integer = Repository.Options.GetValueFromOptions(Of Integer)("erecording_department")
+                    Dim cashDrawer As Integer = Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingCashDrawer)
+                    Dim department As Integer = Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingDepartment)
                     ' The handler's return value does not affect this step. Only an exception
                     ' makes it fail.
                     _requestPackage.StateController.RaiseCreateReceiptEvent(New ReceiptEventArgs(_requestPackage, department, cashDrawer, Me))
@@ -72,7 +72,7 @@ Namespace Workflow
                 addHistory = New ePackageHistory With {.DateTime = Now(), _
                                                         .Details = errorFound.Message & " (" & errorFound.StackTrace & errorMessage & ")", _
                                                         .ePackageID = ePackageId, _
-                                                        .StatusID = 5, _
+                                                        .StatusID = TypeDefinition.StatusType.Error, _
                                                         .UserID = CInt(Manager.BrateNoUser.UserID), _
                                                         .Title = "Error", _
                                                         .Workstation = System.Environment.MachineName}

@@ -46,7 +46,7 @@ Namespace Workflow
                         ' Review queue by <user> from <workstation>."
                         Dim history As New ePackageHistory With {.ePackageID = _requestPackage.ePackageId,
                                                                                     .DateTime = Now,
-                                                                                    .StatusID = 1,
+                                                                                    .StatusID = TypeDefinition.StatusType.Received,
                                                                                     .Title = "Reviewed/Moved",
                                                                                     .Workstation = System.Environment.MachineName,
                                                                                     .UserID = CInt(Manager.BrateNoUser.UserID),
