@@ -68,14 +68,11 @@ Public MustInherit Class AEntityBase
                 If Not Me.validateListTypes(prop, col) Then childrenValid = False
 
             ElseIf (interfaceType IsNot Nothing) AndAlso prop.GetValue(Me, Nothing) IsNot Nothing Then
-                Dim value = DirectCast(prop.GetValue(Me, Nothing), Object)
-                ' The new instance is only used to test its type, so the child's runtime type
-                ' needs a public parameterless constructor.
-                Dim v = DirectCast(Activator.CreateInstance(value.GetType), Object)
-                Dim doesInheritAbstract As Boolean = v.GetType.IsSubclassOf(GetType(AEntityBase))
+                Dim value = prop.GetValue(Me, Nothing)
+                Dim doesInheritAbstract As Boolean = value.GetType.IsSubclassOf(GetType(AEntityBase))
 
                 If (doesInheritAbstract) Then
-                    Dim child As AEntityBase = DirectCast(prop.GetValue(Me, Nothing), AEntityBase)
+                    Dim child As AEntityBase = DirectCast(value, AEntityBase)
                     If Not Me.checkValidityAndAddErrors(child) Then
                         childrenValid = False
                     End If

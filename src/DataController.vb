@@ -60,21 +60,21 @@ Public Class DataController
     ''' Every call returns a new context, which the caller owns and disposes.
     ''' </summary>
     Friend Shared Function GetContext() As brateno_eRecordingEntities
-        Dim conanStringBuilder As System.Data.EntityClient.EntityConnectionStringBuilder = New System.Data.EntityClient.EntityConnectionStringBuilder()
+        Dim connectionBuilder As System.Data.EntityClient.EntityConnectionStringBuilder = New System.Data.EntityClient.EntityConnectionStringBuilder()
 
         ' ConnectionInfo must therefore be a SQL Server connection string.
-        conanStringBuilder.Provider = "System.Data.SqlClient"
+        connectionBuilder.Provider = "System.Data.SqlClient"
 
-        conanStringBuilder.ProviderConnectionString = ConnectionInfo
+        connectionBuilder.ProviderConnectionString = ConnectionInfo
 
         Dim assembly As String = Reflection.Assembly.GetExecutingAssembly().FullName
 
-        conanStringBuilder.Metadata = String.Format("res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.csdl|" +
+        connectionBuilder.Metadata = String.Format("res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.csdl|" +
                                                     "res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.ssdl|" +
                                                     "res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.msl", _
                                                     assembly)
 
-        Return New brateno_eRecordingEntities(conanStringBuilder.ToString())
+        Return New brateno_eRecordingEntities(connectionBuilder.ToString())
     End Function
 
 #End Region

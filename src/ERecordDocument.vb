@@ -7,7 +7,7 @@ Public Class ERecordDocument
 
     Private _code As String = String.Empty
     Private _consideration As Decimal = 0
-    Private _instrumentType As String = String.Empty
+    Private _instrumentCode As String = String.Empty
     ''' <summary>
     ''' Grantees and Grantors start as empty lists, so callers can Add without a null check. The
     ''' setters accept any list, including Nothing.
@@ -41,15 +41,12 @@ Public Class ERecordDocument
         End Set
     End Property
 
-    ''' <summary>
-    ''' InstrumentCode is backed by _instrumentType; the field name differs from the property.
-    ''' </summary>
     Public Property InstrumentCode As String Implements IERecordDocument.InstrumentCode
         Get
-            Return _instrumentType
+            Return _instrumentCode
         End Get
         Set(ByVal value As String)
-            _instrumentType = value
+            _instrumentCode = value
         End Set
     End Property
 

@@ -14,7 +14,7 @@ Public Class ERequestPackage
     ''' </summary>
     Private _dateTimeOf As DateTime?
     Private _internalAcctId As Integer = 0
-    Private _statusType As IStatus
+    Private _status As IStatus
     Private _originalXml As String = String.Empty
     Private _isProcessed As Boolean = False
     Private _ePackageId As Integer = 0
@@ -111,13 +111,13 @@ Public Class ERequestPackage
     ''' </summary>
     Public Property Status As IStatus Implements IRequestPackage.Status
         Get
-            If _statusType Is Nothing Then
-                _statusType = New Status
+            If _status Is Nothing Then
+                _status = New Status
             End If
-            Return _statusType
+            Return _status
         End Get
         Set(value As IStatus)
-            _statusType = value
+            _status = value
         End Set
     End Property
 

@@ -55,22 +55,22 @@ Partial Public Class PackageTestProvider
         Dim accepted As New [Object].Status With {.Description = [Object].StatusType.Accepted}
         Dim received As New [Object].Status With {.Description = [Object].StatusType.Received}
 
-        Dim sl As New List(Of [Object].IStatus)
-        sl.Add(rejected)
-        sl.Add(recorded)
-        sl.Add(accepted)
-        sl.Add(received)
+        Dim statuses As New List(Of [Object].IStatus)
+        statuses.Add(rejected)
+        statuses.Add(recorded)
+        statuses.Add(accepted)
+        statuses.Add(received)
 
         ' With a fixed seed of 0, i is the same on every call. Next excludes its upper bound, so i
-        ' is 0, 1 or 2 and only the first three entries of sl can be chosen.
+        ' is 0, 1 or 2 and only the first three entries of statuses can be chosen.
         Dim rnd As New System.Random(0)
         Dim i = rnd.Next(0, 3)
 
 
         Dim pid As Integer = 1
-        ' Any other numeric id gets sl(i), while a non-numeric id gets Recorded.
+        ' Any other numeric id gets statuses(i), while a non-numeric id gets Recorded.
         If Integer.TryParse(packageId, pid) Then
-            Return sl(i)
+            Return statuses(i)
         End If
 
         Return recorded
