@@ -179,7 +179,7 @@ Namespace Common.Domain
         ''' </summary>
         Private Shared Function CreateResourcePath(ByVal statusType As StatusType) As String
             'Get the resource directory from options table.
-            Dim resourcePath = ERecordingModule.DataAccess.Repository.Options.GetValueFromOptions(Of String)("resource_path")
+            Dim resourcePath = ERecordingModule.DataAccess.Repository.Options.GetValueFromOptions(Of String)(Keys.BrateNoResourcePath)
             'Set the default empty directory to start.
             Dim statusFolder = String.Empty
             'Create the status folder based on status.

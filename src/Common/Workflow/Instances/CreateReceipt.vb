@@ -33,8 +33,8 @@ Namespace Common.Workflow.Instances
                 If _requestPackage.Status.Description = Common.TypeDefinition.StatusType.Received Then
                     ' Both ids are read from the options store each time the step runs, so a
                     ' changed option takes effect on the next package.
-                    Dim cashDrawerId As Integer = DataAccess.Repository.Options.GetValueFromOptions(Of Integer)("erecording_cash_drawer")
-                    Dim departmentId As Integer = DataAccess.Repository.Options.GetValueFromOptions(Of Integer)("erecording_department")
+                    Dim cashDrawerId As Integer = DataAccess.Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingCashDrawer)
+                    Dim departmentId As Integer = DataAccess.Repository.Options.GetValueFromOptions(Of Integer)(Keys.eRecordingDepartment)
 
 
                     'We need to call a method that initiates a Receipt event.
@@ -72,7 +72,7 @@ Namespace Common.Workflow.Instances
             ' trace.
             If errorFound.InnerException IsNot Nothing Then inner = ";  " & errorFound.InnerException.ToString
             Dim document = DataAccess.Repository.GetContext
-            Dim errorHistory As New ePackageHistory With {.DateTime = Now, .Details = errorFound.Message & " (" & errorFound.StackTrace & inner & ")", .ePackageID = ePackageId, .StatusID = 5, .UserID = Manager.BrateNoUser.UserID, .Title = "Error", .Workstation = Environment.MachineName}
+            Dim errorHistory As New ePackageHistory With {.DateTime = Now, .Details = errorFound.Message & " (" & errorFound.StackTrace & inner & ")", .ePackageID = ePackageId, .StatusID = Common.TypeDefinition.StatusType.Error, .UserID = Manager.BrateNoUser.UserID, .Title = "Error", .Workstation = Environment.MachineName}
 
             document.AddToePackageHistory(errorHistory)
             ' The history entry is saved immediately, so it is stored even though this step then
